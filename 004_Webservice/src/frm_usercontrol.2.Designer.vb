@@ -1,0 +1,52 @@
+Partial Class frm_usercontrol
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents txtUserID As System.Windows.Forms.TextBox
+    Public WithEvents _lbl_email_2 As System.Windows.Forms.Label
+    Public WithEvents _lbl_email_1 As System.Windows.Forms.Label
+    Public WithEvents _lbl_email_0 As System.Windows.Forms.Label
+    Public WithEvents _lbl_benutzer_0 As System.Windows.Forms.Label
+    Public WithEvents _lbl_unternehmen_0 As System.Windows.Forms.Label
+    Public WithEvents cmd_edit_pass As System.Windows.Forms.Button
+    Public WithEvents cmd_set_pass As System.Windows.Forms.Button
+    Public WithEvents _lbl_edit_pass_0 As System.Windows.Forms.Label
+    Public WithEvents _lbl_edit_pass_repeat_0 As System.Windows.Forms.Label
+    Public WithEvents Shape2 As System.Windows.Forms.Label
+    Friend WithEvents colID As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cmdBenutzerLoeschen As System.Windows.Forms.Button
+    Public WithEvents SSTab_data As System.Windows.Forms.TabControl
+    Public WithEvents _SSTab_data_TabPage0 As System.Windows.Forms.TabPage
+    Public WithEvents cmd_user_neu As System.Windows.Forms.Button
+    Public WithEvents cmdPWSpeichern As System.Windows.Forms.Button
+    Public WithEvents txtPasswort1 As System.Windows.Forms.TextBox
+    Public WithEvents txtPasswort2 As System.Windows.Forms.TextBox
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents _frm_data_0 As System.Windows.Forms.GroupBox
+    Public WithEvents txtLoeschen As System.Windows.Forms.TextBox
+    Friend WithEvents cmd_edit_email As System.Windows.Forms.Button
+    Public WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Public WithEvents txtKunde As System.Windows.Forms.TextBox
+    Public WithEvents txtAnmeldung As System.Windows.Forms.TextBox
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents _lbl_header_data_1 As System.Windows.Forms.Label
+    Public WithEvents _SSTab_data_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents cmdDelete As System.Windows.Forms.Button
+    Public WithEvents txtindex As System.Windows.Forms.TextBox
+    Public WithEvents treeDaten As System.Windows.Forms.TreeView
+    Public WithEvents txtTitel As System.Windows.Forms.TextBox
+    Public WithEvents frm_kddata As System.Windows.Forms.GroupBox
+    Public WithEvents lbHilfe As System.Windows.Forms.Label
+    Public WithEvents cmdAdmin As System.Windows.Forms.Button
+    Friend WithEvents cmdExpand As System.Windows.Forms.Button
+    Friend WithEvents cmdKnotenSchliessen As System.Windows.Forms.Button
+    Friend WithEvents EtrasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AlteDatenLöschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateienOhneDatenbankeintragLöschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DatenbankeinträgeOhneDateienLöschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DatenImINternetÜberprüfenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+End Class
