@@ -85,7 +85,7 @@ Partial Public Class frmStart
 	''' The branch taken depends first on lstauswahl.Tag (Abmeldung2, Abmeldung1), then on the
 	''' heading (Standort-Bem., Pause, otherwise the inspection or setup save).
 	''' </summary>
-	Private Sub cmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub cmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSpeichern.Click
 		On Error GoTo Fehler
 		Dim tempvar As Boolean
 		Dim sEingKontrolle As String
@@ -545,7 +545,7 @@ Fehler:
 		temp = Nothing
 	End Function
 	
-	Private Sub txtHinweis_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub txtHinweis_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHinweis.GotFocus
 		' Errors while switching the input panel are ignored.
 		Try
 			' The soft keyboard is always enabled for bait headings. The entered quantity is kept
@@ -570,7 +570,7 @@ Fehler:
 		End Try
 	End Sub
 	
-	Private Sub txtHinweis_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+	Private Sub txtHinweis_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHinweis.KeyDown
 		
 		
 		' On the Nautiz X5 every key except Control is marked handled, so it never reaches the

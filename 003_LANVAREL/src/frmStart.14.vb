@@ -86,7 +86,7 @@ Partial Public Class frmStart
     End Function
 
 
-    Private Sub txtHinweis_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtHinweis_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtHinweis.KeyPress
 
         'Sonderzeichen
 
@@ -201,7 +201,7 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub txtHinweis_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtHinweis_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHinweis.KeyUp
         'Großschreibung und Sonderzeichen
 
         Dim Strich As Keys

@@ -370,7 +370,7 @@ Partial Public Class frmStart
 
 
     ' Aufpassen Köderwechselung ?!
-    Private Sub txtHinweis_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtHinweis_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHinweis.LostFocus
         Try
             ' Disabling the InputPanel hides the soft keyboard when the box loses focus.
             InputPanel1.Enabled = False
@@ -398,7 +398,7 @@ Partial Public Class frmStart
         End Try
     End Sub
 
-    Private Sub txtHinweis_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtHinweis_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHinweis.TextChanged
         ' Barcode and UV input must not filter the list while it is being typed or scanned.
         If txtEingKontrolle.Text = "Barcode" Then Exit Sub
         If txtEingKontrolle.Text = "UV" Then Exit Sub
@@ -419,7 +419,7 @@ Partial Public Class frmStart
     End Sub
 
 
-    Private Sub lbUeberschrift_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lbUeberschrift_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbUeberschrift.TextChanged
         ' Every heading assignment, including those in Verarbeiten, runs this synchronously before
         ' the next statement.
         UeberschriftEinstellen(False)

@@ -100,7 +100,7 @@ Partial Public Class frmStart
 #Region " Programmnavigation "
 #Region " Code zur Sprungnavigation auf anderes Formular "
 
-  Private Sub mnuBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub mnuBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBack.Click
     ZUrueckMenue()
   End Sub
 

@@ -368,7 +368,7 @@ Partial Public Class frmStart
             End If
         End If
     End Sub
-    Private Sub cmdInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdInfo.Click
         'infobutton enabled auf false setzen
         Dim frm As frmInfo
         Try
@@ -421,7 +421,7 @@ Partial Public Class frmStart
         End Try
 
     End Sub
-    Private Sub cmdNachfolger_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdNachfolger_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNachfolger.Click
         On Error GoTo FehlerbehandlungVonBefehlscmdNachfolger_Click
         ' The button stays disabled while the dialog is open to block a second click. It is
         ' enabled again on every exit path, including the error handler.
@@ -507,7 +507,7 @@ FehlerbehandlungVonBefehlscmdVorgaenger_Click:
         DeaktIstAktiv = False
         frm = Nothing
     End Sub
-    Private Sub mnuWeiter_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuWeiter_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuWeiter.Click
         WeiterTasteMenue()
     End Sub
     Private Sub WeiterTasteMenue()

@@ -150,7 +150,7 @@ L0:
     ''' The button stays disabled while handling, against double taps, and it is re-enabled on both
     ''' exits.
     ''' </summary>
-    Private Sub cmdKontrolle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdKontrolle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdKontrolle.Click
 
         On Error GoTo L0
         DeaktIstAktiv = False
@@ -217,7 +217,7 @@ L0:
         cmdKontrolle.Enabled = True
     End Sub
 
-    Private Sub cmdAlle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdAlle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAlle.Click
 
         Dim sIdKoderprotokoll As String
         Dim sUVReihenfolge As String
@@ -696,7 +696,7 @@ L0:
         End If
     End Sub
 
-    Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         OKKlicken()
     End Sub
 

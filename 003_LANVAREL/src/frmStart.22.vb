@@ -387,11 +387,11 @@ Partial Public Class frmStart
         us = Nothing
     End Sub
 
-    Private Sub mnuauswaehlen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuauswaehlen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuauswaehlen.Click
         IndexAendernVerarbeiten()
     End Sub
 
-    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Beenden()
     End Sub
 
@@ -416,7 +416,7 @@ Partial Public Class frmStart
         clsSound = Nothing
     End Function
 
-    Private Sub timerScanpiep_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub timerScanpiep_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timerScanpiep.Tick
         ' Static keeps the count between ticks. The timer stops once the count equals
         ' KSCAN_RET_TYPE_UNKNOWN, and the count then starts again at 0.
         Static temp As Integer = 0
@@ -428,7 +428,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub cmdKomm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdKomm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKomm.Click
         cmdCommOeffnen()
     End Sub
 
@@ -498,7 +498,7 @@ Partial Public Class frmStart
         sign = Nothing
     End Sub
 
-    Private Sub cmdCamera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCamera_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCamera.Click
         Kamerastarten()
     End Sub
 

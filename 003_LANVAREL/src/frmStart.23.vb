@@ -170,7 +170,7 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub MenuItem1_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub MenuItem1_Click(eventSender As Object, eventArgs As EventArgs) Handles MenuItem1.Click
         DeaktIstAktiv = True
         Dim fVersion As New frmVersion
         fVersion.ShowDialog()
@@ -178,7 +178,7 @@ Partial Public Class frmStart
         fVersion = Nothing
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Stops after iTimerTop + 2 ticks. With iTimerTop = 3, ticks 1–4 count up and tick 5 ends
         ' the wait and clears m_bKeyFlag.
         If TimerZaehler > iTimerTop Then
@@ -191,7 +191,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub txtTest_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtTest_TextChanged(sender As Object, e As EventArgs) Handles txtTest.TextChanged
         ' Text that is not numeric, such as the "ok" set by the timer, leaves iTimerTop unchanged.
         If IsNumeric(txtTest.Text) Then
             If txtTest.Text <> "" Then
@@ -225,7 +225,7 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub cmdErgebnis_Click(sender As Object, e As EventArgs)
+    Private Sub cmdErgebnis_Click(sender As Object, e As EventArgs) Handles cmdErgebnis.Click
         ' The button is disabled while its dialog is open, so a second tap cannot open the dialog
         ' twice.
         cmdErgebnis.Enabled = False
@@ -249,7 +249,7 @@ Partial Public Class frmStart
         cmdErgebnis.Enabled = True
     End Sub
 
-    Private Sub txtKM_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtKM_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtKM.KeyPress
         ' Code 8 is backspace and must pass so the user can delete digits.
         If Asc(e.KeyChar.ToString) <> 8 Then
             If InStr("1234567890", e.KeyChar.ToString) = 0 Then
@@ -375,11 +375,11 @@ Partial Public Class frmStart
 
     End Function
 
-    Private Sub txtZeit_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub txtZeit_KeyDown(sender As Object, e As KeyEventArgs) Handles txtZeit.KeyDown
 
     End Sub
 
-    Private Sub txtZeit_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtZeit_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtZeit.KeyPress
         If Asc(e.KeyChar.ToString) <> 8 Then
             ' Only characters needed for "dd.MM.yyyy HH:mm:ss" are allowed. Code 8 (backspace)
             ' always passes.
@@ -389,7 +389,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub txtZeit_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtZeit_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtZeit.Validating
         Dim dAktZeitpunkt As DateTime
         Dim Cultures As New CultureInfo("de-DE")
         Try
@@ -404,7 +404,7 @@ Partial Public Class frmStart
         Cultures = Nothing
     End Sub
 
-    Private Sub cboPausendauer_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub cboPausendauer_KeyPress(sender As Object, e As KeyPressEventArgs) Handles cboPausendauer.KeyPress
         If Asc(e.KeyChar.ToString) <> 8 Then
             If InStr("1234567890", e.KeyChar.ToString) = 0 Then
                 DeaktIstAktiv = True
@@ -415,7 +415,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub cboPausendauer_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboPausendauer_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cboPausendauer.Validating
         If cboPausendauer.Text = "" Then
             ' Focus stays here until a duration is entered.
             e.Cancel = True
@@ -456,11 +456,11 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub mnuBluetooth_Click(sender As Object, e As EventArgs)
+    Private Sub mnuBluetooth_Click(sender As Object, e As EventArgs) Handles mnuBluetooth.Click
         Call BluetoothStarten()
     End Sub
 
-    Private Sub mnuNeuEinlesen_Click(sender As Object, e As EventArgs)
+    Private Sub mnuNeuEinlesen_Click(sender As Object, e As EventArgs) Handles mnuNeuEinlesen.Click
         Dim cLokSch As New clsSchreiben
         Dim l As Integer
         Try
@@ -473,7 +473,7 @@ Partial Public Class frmStart
         cLokSch = Nothing
     End Sub
 
-    Private Sub btnArtikelText_Click(sender As Object, e As EventArgs)
+    Private Sub btnArtikelText_Click(sender As Object, e As EventArgs) Handles btnArtikelText.Click
         Dim lIndex As Integer
         Dim cLokSchr As New clsSchreiben
         Dim sIDArtikel As String = ""
@@ -502,7 +502,7 @@ Partial Public Class frmStart
             Me.txtHinweis.Enabled = True
         End If
     End Sub
-    Private Sub mnuWLAN_Click(sender As Object, e As EventArgs)
+    Private Sub mnuWLAN_Click(sender As Object, e As EventArgs) Handles mnuWLAN.Click
         ' The menu requires the copy under DRAVATRO_ERG\Updates, while WLANAbgleichstarten launches the
         ' one under DRAVATRO_ERG\DRAVATRO. Beenden runs even if the last entry could not be written.
         If File.Exists("DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
@@ -544,7 +544,7 @@ Partial Public Class frmStart
         Return bNumerisch
     End Function
 
-    Private Sub txtHinweis_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtHinweis_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtHinweis.Validating
         If Not Eingabetest() Then
             e.Cancel = True
             DeaktIstAktiv = True
@@ -553,7 +553,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub InputPanel1_EnabledChanged(sender As Object, e As EventArgs)
+    Private Sub InputPanel1_EnabledChanged(sender As Object, e As EventArgs) Handles InputPanel1.EnabledChanged
         PanelEinstellen(InputPanel1.Enabled)
     End Sub
 
@@ -561,16 +561,16 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub txtZeit_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtZeit_TextChanged(sender As Object, e As EventArgs) Handles txtZeit.TextChanged
 
     End Sub
 
-    Private Sub ContMenuExit_Popup(sender As Object, e As EventArgs)
+    Private Sub ContMenuExit_Popup(sender As Object, e As EventArgs) Handles ContMenuExit.Popup
 
     End Sub
 
 
-    Private Sub MenuItem5_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub MenuItem5_Click(eventSender As Object, eventArgs As EventArgs) Handles MenuItem5.Click
         ' Following the rule in DateiEntschluesseln, this writes "DRAVATRO_ERG\WM_fallegeb.txt".
         DateiEntschluesseln("DRAVATRO_ERG\6__WM_fallegeb.txt")
     End Sub
@@ -628,7 +628,7 @@ Partial Public Class frmStart
         oClsCrypto = Nothing
     End Function
 
-    Private Sub chDeaktivieren_CheckStateChanged(sender As Object, e As EventArgs)
+    Private Sub chDeaktivieren_CheckStateChanged(sender As Object, e As EventArgs) Handles chDeaktivieren.CheckStateChanged
         If chDeaktivieren.CheckState = CheckState.Checked Then
             DeaktIstAktiv = True
             ' Answering No unchecks the box. The new Unchecked state raises this event again but
@@ -640,10 +640,10 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub chDeaktivieren_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub chDeaktivieren_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles chDeaktivieren.Validating
     End Sub
 
-    Private Sub txtBemerkung_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtBemerkung_TextChanged(sender As Object, e As EventArgs) Handles txtBemerkung.TextChanged
 
     End Sub
 

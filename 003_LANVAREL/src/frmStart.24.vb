@@ -33,11 +33,11 @@ Partial Public Class frmStart
     End Sub
 
 
-    Private Sub lbUeberschrift_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lbUeberschrift_ParentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbUeberschrift.ParentChanged
 
     End Sub
 
-    Private Sub chEinschraenken_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chEinschraenken_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chEinschraenken.CheckStateChanged
 
     End Sub
 
