@@ -7,14 +7,6 @@ Imports Microsoft.WindowsCE
 #End If
 Partial Public Class frmStart
 	Inherits System.Windows.Forms.Form
-	Dim cSchreib As clsSchreiben
-    Dim Start_idProjekt As String
-    Dim Start_IDStandort As String
-	Dim IdMitarbeiter As String
-	Dim IDRaum As String
-	Dim IDGebaeude As String
-    Friend WithEvents txtHinweis As System.Windows.Forms.TextBox
-    Friend WithEvents lbUeberschrift As System.Windows.Forms.Label
 	
 	'Speichert den Datensatz ab.
 	Private Sub UVLampenSpeichern()

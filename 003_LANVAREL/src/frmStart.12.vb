@@ -8,13 +8,6 @@ Imports SharpExCS
 Partial Public Class frmStart
 	Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Besides naming scanner return types, these values serve below as the entry index limit (11)
-    ''' and as indexes 13 and 14 into STEinstellungen.
-    ''' </summary>
-    Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
-    Const KSCAN_RET_TYPE_BOOKLAND As Integer = 14
 
 
 

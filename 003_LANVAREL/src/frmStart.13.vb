@@ -12,10 +12,6 @@ Partial Public Class frmStart
 	
 	Dim szBarData As New System.Text.StringBuilder(2711) ' char[2711];
 	Dim szBarType As New System.Text.StringBuilder(32)
-	Const KSCAN_RET_TYPE_CODE_93 = &HA
-	Const KSCAN_RET_TYPE_CODE_35 = &HB
-	Const KSCAN_RET_TYPE_PDF417 = &HC
-	Const KSCAN_RET_TYPE_MACRO_PDF417_ERROR = 19
 	
 	Dim ContAktiv As Boolean = False
 	Dim cSchreib As clsSchreiben = New clsSchreiben

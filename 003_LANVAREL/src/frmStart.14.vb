@@ -4,7 +4,6 @@ Option Explicit On
 Partial Public Class frmStart
     Inherits System.Windows.Forms.Form
 
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
 
 
     Private Function HinweisEinstellen(ByVal e As System.Windows.Forms.KeyEventArgs, ByVal sender As Object) As Boolean

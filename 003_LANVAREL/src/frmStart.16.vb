@@ -7,8 +7,6 @@ Partial Public Class frmStart
 
 #Region " Constants"
 
-    Private Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Private Const KSCAN_RET_TYPE_PDF417 As Integer = 12
 #End Region
 
 #Region " Variables"

@@ -2,7 +2,6 @@ Option Compare Text
 
 Partial Public Class frmStart
   Inherits System.Windows.Forms.Form
-  Private Const KSCAN_RET_TYPE_CODE_93 As Integer = 10
 
 #Region " Code zur Auswahl einstellen "
 

@@ -5,14 +5,6 @@ Partial Public Class frmStart
 
 #Region "Variablen"
     '-----------------------------------
-    Private Const KSCAN_RET_TYPE_CODE_93 As Integer = 10
-    Private Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Private Const KSCAN_RET_TYPE_PDF417 As Integer = 12
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
-    Private Const KSCAN_RET_TYPE_BOOKLAND As Integer = 14
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417_INC As Integer = 18
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417_ERROR As Integer = 19
-    Private Const KSCAN_RET_TYPE_UNKNOWN As Integer = 20
 
     '--------------------------------------------
 #End Region

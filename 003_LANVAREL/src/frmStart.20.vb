@@ -5,14 +5,6 @@ Imports Microsoft.Win32
 Partial Public Class frmStart
 	Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' In this file these values serve only as indices into STEinstellungen and as the entry number
-    ''' passed to Kontrolle.
-    ''' </summary>
-    Private Const KSCAN_RET_TYPE_CODE_93 As Integer = 10
-    Private Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
-    Private Const KSCAN_RET_TYPE_BOOKLAND As Integer = 14
 
     ''' <summary>
     ''' Preselects the list entry and amount for bait slot 1, 2 or 3 from the stored setup values.

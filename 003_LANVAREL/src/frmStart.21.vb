@@ -16,24 +16,12 @@ Partial Public Class frmStart
 
 #Region "Konstanten"
 
-    ''' <summary>
-    ''' In this form these two values serve only as indexes into STEinstellungen: entry 10 switches
-    ''' on the tube-change step and entry 11 the tray-cleaning step after the UV counts.
-    ''' </summary>
-    Private Const KSCAN_RET_TYPE_CODE_93 As Integer = 10
-    Private Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
 
 #End Region
 
-    Private Declare Function KScanRead Lib "KScanBar.dll" () As Boolean             '{is scanner active}
-    Private Declare Function KScanReadCancel Lib "KScanBar.dll" () As Boolean    '{Turn off scanner}
-    Private Declare Function KScanGetScanData Lib "KScanBar.dll" (ByVal szBarDate As StringBuilder, ByVal szBarType As StringBuilder) As Boolean
 
 
-    Public Declare Function PlaySound Lib "Coredll" Alias "PlaySoundW" (ByVal lpszName As String, _
-    ByVal hModule As Long, ByVal dwFlags As Long) As Long
 
-    Private Const WM_BAR_DECODED_DATA As Integer = 2024
 
     Private Sub frmStart_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 

@@ -9,7 +9,6 @@ Imports System.Threading
 Partial Public Class frmStart
     Inherits System.Windows.Forms.Form
 
-    Const KSCAN_RET_TYPE_UNKNOWN As Integer = 20 'Invalid Value meaning RetType is UnKnown
 
     Private Sub WLANAbgleichstarten()
         DeaktIstAktiv = True

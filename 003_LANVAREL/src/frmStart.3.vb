@@ -12,13 +12,6 @@ Partial Public Class frmStart
 
 #Region "Enum"
 	'Vom BarCodeFormat abhängiges Feld füllen für Datenanzeige
-	Private Const KSCAN_RET_TYPE_CODE_93 As Int32 = 10
-	Private Const KSCAN_RET_TYPE_CODE_35 As Int32 = 11
-	Private Const KSCAN_RET_TYPE_PDF417 As Integer = 12
-	Private Const KSCAN_RET_TYPE_MACRO_PDF417 As Int32 = 13
-	Private Const KSCAN_RET_TYPE_BOOKLAND As Int32 = 14
-	Private Const KSCAN_RET_TYPE_MACRO_PDF417_INC As Int32 = 18
-	Private Const KSCAN_RET_TYPE_MACRO_PDF417_ERROR As Int32 = 19
 #End Region
 
 #Region "Dim"

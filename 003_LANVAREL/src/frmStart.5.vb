@@ -15,10 +15,6 @@ Imports System.Windows.Forms.Cursor
 Partial Public Class frmStart
     Inherits System.Windows.Forms.Form
 
-    Private Const KSCAN_RET_TYPE_CODE_93 As Integer = 10
-    Private Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Private Const KSCAN_RET_TYPE_PDF417 As Integer = 12
-    Private Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
 
     Private Sub ListeMaengel(ByVal IDProjekt As String, ByVal Sub_idStandort As String, sDatei As String, AlleStandorte As Boolean)
         Dim liMaengel As Short

@@ -3,15 +3,6 @@ Option Compare Text
 Partial Public Class frmStart
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' The value 11 is used as the number of inspection entries and as the index of the save step.
-    ''' The loop end, the save check and the literal "11" further down must stay equal.
-    ''' </summary>
-    Const KSCAN_RET_TYPE_CODE_35 As Integer = 11
-    Const KSCAN_RET_TYPE_MACRO_PDF417 As Integer = 13
-    Const KSCAN_RET_TYPE_BOOKLAND As Integer = 14
-    Const KSCAN_RET_TYPE_MACRO_PDF417_INC As Integer = 18
-    Const KSCAN_RET_TYPE_UNKNOWN As Integer = 20
 
 #Region ", Kontrolle"
     '**** Unterprogramm im Formularkopf !
