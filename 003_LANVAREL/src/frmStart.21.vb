@@ -116,6 +116,31 @@ L0:
 
     End Sub
 
+    ''' <summary>
+    ''' Reads INI.txt and the settings beside the program and starts a fresh run at the employee
+    ''' list. sDatei gets "Listen" when the employee list from DRAVATRO-Monitor is missing, and
+    ''' "Einstellungen" when the camera or backup path from INI.txt does not exist.
+    ''' </summary>
+    Private Sub NeuStarten(ByRef sDatei As String)
+        cSchreib.IniDatenLesen()
+        cSchreib.EinstellungenLesen()
+        cSchreib.AufstellenKontrolleErgaenzen()
+        cSchreib.KontrollreihenfolgeLesen(False)
+        If System.IO.File.Exists(SDatenpfad & "\lst_mitarbeiter.txt") = False Then
+            sDatei = "Listen"
+            Exit Sub
+        End If
+        If System.IO.Directory.Exists(SKameraPfad) = False Or System.IO.Directory.Exists(sDSPfad) = False Then
+            sDatei = "Einstellungen"
+        End If
+        Kontrollergzuruecksetzen(True)
+        AufstellenZuruecksetzen(True)
+        UVErgzuruecksetzen()
+        ListeMitarbeiter(SDatenpfad & "\lst_mitarbeiter.txt")
+        If lstauswahl.Items.Count <> 0 Then lstauswahl.SelectedIndex = 0
+        lstauswahl.Focus()
+    End Sub
+
     Private Sub eventWnd_MsgProcessed(ByRef msg As Microsoft.WindowsCE.Forms.Message)
 
         Select Case msg.Msg

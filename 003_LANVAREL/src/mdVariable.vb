@@ -1504,7 +1504,7 @@ Feherler:
 
 
         frmUhrzeit.ShowDialog()
-
+        If UhrzeitOK Then Application.Run(frmStart)
 
     End Sub
 
