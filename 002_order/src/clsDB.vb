@@ -10,9 +10,11 @@ Public Class clsDB
         ' it is closed again.
         If Verb.State = ConnectionState.Open Then Return True
         ' CodeBase is a URI, so the directory comes back as "file:\C:\App"; dropping six
-        ' characters leaves "C:\App".
+        ' characters leaves "C:\App". Under Mono it is "file:/app"; dropping five leaves "/app".
         If Microsoft.VisualBasic.Left(EigPfad, 6) = "file:\" Then
             EigPfad = Microsoft.VisualBasic.Right(EigPfad, Len(EigPfad) - 6)
+        ElseIf Microsoft.VisualBasic.Left(EigPfad, 6) = "file:/" Then
+            EigPfad = Microsoft.VisualBasic.Right(EigPfad, Len(EigPfad) - 5)
         End If
         If sWelche = "Lokal" Then
             sST = EigPfad & "\Lokal.mdb"

@@ -3,8 +3,8 @@ Option Explicit On
 Imports System.IO
 Public Class clsVerz
     ''' <summary>
-    ''' CodeBase is a file URI, so the directory built from it starts with "file:\", which is
-    ''' stripped before use.
+    ''' CodeBase is a file URI, so the directory built from it starts with "file:\" (Mono:
+    ''' "file:/"), which is stripped before use.
     ''' </summary>
     Public PfadImportDS As String = IO.Path.GetDirectoryName _
                               (System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Scanner_Ergebnisse\"
@@ -20,6 +20,8 @@ Public Class clsVerz
         Dim bVorhanden As Boolean = False
         If Left(PfadImportSich, 6) = "file:\" Then
             PfadImportSich = Right(PfadImportSich, Len(PfadImportSich) - 6)
+        ElseIf Left(PfadImportSich, 6) = "file:/" Then
+            PfadImportSich = Right(PfadImportSich, Len(PfadImportSich) - 5)
         End If
         Dim Dir As DirectoryInfo = New DirectoryInfo(PfadImportSich)
         ReDim Importdateien(0)
@@ -88,10 +90,10 @@ Public Class clsVerz
         Dim bMitVorhandenenDateien As Boolean = False
         VerzZaehler = 0
         VorhandeneDS = 0
-        For Each d As DirectoryInfo In Dir.GetDirectories()
+        For Each d As DirectoryInfo In Dir.GetDirectories().OrderBy(Function(x) x.Name, StringComparer.OrdinalIgnoreCase)
             Dim sVerz As String = d.FullName
             Dim sVerzName As String = d.Name
-            If File.Exists(sDatenSichPfad & "\" & sVerzName & "\" & "dravatro.mdb") Then
+            If File.Exists(sDatenSichPfad & "\" & sVerzName & "\" & "DRAVATRO.mdb") Then
 
                 If Not sVerzeichnisse(0).sVerzeichnis = "" Then
                     VerzZaehler += 1
