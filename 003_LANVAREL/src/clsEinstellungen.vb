@@ -33,7 +33,7 @@ Public Class clsEinstellungen
         Dim sSubPfad As String
 
         ' CodeBase points to the executable, so all settings files live beside it.
-        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sSubPfad = sSubPfad & "\Einstellungen.txt"
 
         Dim fstrW As System.IO.StreamWriter

@@ -1481,7 +1481,7 @@ Lokigehzurueck1:
         Dim reader As System.IO.StreamReader
         Dim strBinPfad As String
         Dim sinputBox As String
-        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = strBinPfad & "\INI.txt"
         If System.IO.File.Exists(sPfad) = True Then
             reader = New System.IO.StreamReader(sPfad)
@@ -1634,7 +1634,7 @@ Fehler:
         ReDim strNachfolge(6)
         oEinstellungen = New clsEinstellungen
         iOpNr = 0
-        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = sPfad & "\Einstellungen.txt"
         ' If Einstellungen.txt is absent, it is written first so the reader below has a file to
         ' open.
@@ -1754,7 +1754,7 @@ Fehler:
         Dim AktuelleZeile As Integer
         Dim sReihen() As String
         ReDim sReihen(100)
-        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = sPfad & "\Einstellungen.txt"
 
         If System.IO.File.Exists(sPfad) = True Then
@@ -1819,7 +1819,7 @@ Fehler:
         ReDim sSteuerung(2)
         Dim reader As System.IO.StreamReader
 
-        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        sPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = sPfad & "\Sonst_Einst.txt"
         ' ReDim discards any settings already in memory, so every index is either set from the
         ' file or defaulted below.
