@@ -449,7 +449,7 @@ Fehler:
 	''' of its first character and leading zeros, and SNEuerBArcode, stNeueDaten and
 	''' StVorhandeneDaten with the code as passed in.
 	''' </summary>
-	Private Function NeuerBarcodeBenutzt(ByVal SBarcode As String, ByVal SbarcodeGrund As String) As Boolean
+	Private Function NeuerBarcodeBenutzt(ByVal SBarcode As String, Optional ByVal SbarcodeGrund As String = "") As Boolean
 		Dim tempRefParam4 As Long = 0
 		' UBound is read here, outside the Try, so SStationen must be set before the call. The
 		' same holds for AlleBArcodes below.

@@ -150,6 +150,28 @@ Partial Public Class frmStart
 
     End Function
 
+    ''' <summary>
+    ''' True when the bait ID already stands in VorhKoeder, so each bait enters that list once.
+    ''' </summary>
+    Private Function IDKOederSchonVorhanden(ByVal sIDKoeder As String) As Boolean
+        Dim c As Integer
+        IDKOederSchonVorhanden = False
+        For c = 0 To UBound(VorhKoeder)
+            If VorhKoeder(c).IdKoeder = sIDKoeder Then
+                IDKOederSchonVorhanden = True
+                Exit For
+            End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' True: the step is chosen in lstauswahl. False: it is typed or scanned into txtHinweis and
+    ''' the list takes no input. The focus code elsewhere tests lstauswahl.Enabled for this.
+    ''' </summary>
+    Private Sub ListBoxAktivieren(ByVal bAktiv As Boolean)
+        lstauswahl.Enabled = bAktiv
+    End Sub
+
 #End Region
 #End Region
 End Class
