@@ -15,7 +15,7 @@ Public Class clsDateien
         Dim sSuche As String = ""
 
         ReDim sNamen(0)
-        sSuche = sPfad
+        sSuche = sPfad.Replace("\", IO.Path.DirectorySeparatorChar)
         Dim files As String() = IO.Directory.GetFiles(sSuche)
         If IsNothing(files) = True Then
             sNamen(0) = ""
@@ -25,9 +25,9 @@ Public Class clsDateien
                 'Splitten des Dateinamens, so kann die Verzeichnistiefe berücksichtigt werden, 
                 'ohne den ganzten Pfad. 
                 sDatei = file
-                ' The last part after the final backslash is the bare name, e.g. "C:\Scan\a.txt"
+                ' The last part after the final separator is the bare name, e.g. "C:\Scan\a.txt"
                 ' gives "a.txt".
-                SplitString = Split(sDatei, "\")
+                SplitString = Split(sDatei, IO.Path.DirectorySeparatorChar)
                 sDateiname = SplitString(UBound(SplitString))
                 'Anfügen des Namens an das Feld
                 If nCount = 0 Then
@@ -117,7 +117,7 @@ Public Class clsDateien
     ''' </summary>
     Public Function SComputerLesen(ByRef sString As String) As Boolean
 
-        Dim SDPfad As String = "DRAVATRO_ERG\DRAVATRO\computer.txt"
+        Dim SDPfad As String = SDatenpfad & "\DRAVATRO\computer.txt"
         Dim ReadString As String
         If System.IO.File.Exists(SDPfad) = True Then
             Try
@@ -157,8 +157,8 @@ Public Class clsDateien
         Try
             ' The folder is created only if sPfad\sName is missing. An existing folder is left
             ' untouched.
-            If Not System.IO.Directory.Exists((sPfad & "\" & sName)) Then
-                System.IO.Directory.CreateDirectory((sPfad & "\" & sName))
+            If Not System.IO.Directory.Exists(IO.Path.Combine(sPfad, sName)) Then
+                System.IO.Directory.CreateDirectory(IO.Path.Combine(sPfad, sName))
             End If
             Return True
         Catch ex As Exception

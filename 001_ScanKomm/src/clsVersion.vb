@@ -38,7 +38,7 @@ Public Class clsVersion
         End If
 
         'Kamera
-        SDPfad = "DRAVATRO_ERG\Version_Kamera.txt"
+        SDPfad = SDatenpfad & "\Version_Kamera.txt"
         bExists = System.IO.File.Exists(SDPfad)
         If bExists = True Then
             Dim SR As New System.IO.StreamReader(SDPfad, System.Text.Encoding.Default)

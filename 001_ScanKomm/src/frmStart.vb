@@ -45,7 +45,6 @@ Public Class frmStart
             i = 0
 
             sBilder = objDateien.VorhandeneDateien(SDatenpfad & "\Bilder")
-            ianzBilder = UBound(sBilder)
 
             ' Wenn keine Dateien vorhanden, dann abbrechen
             If sBilder(0) = "" Then GoTo bildKopiert
@@ -79,7 +78,6 @@ bildKopiert:
             i = 0
 
             sUnterschriften = objDateien.VorhandeneDateien(SDatenpfad & "\Unterschriften")
-            iAnzUnterschriften = UBound(sUnterschriften)
 
             ' Wenn keine Dateien vorhanden, dann abbrechen
             If sUnterschriften(0) = "" Then GoTo unterschriftKopiert
@@ -314,7 +312,7 @@ datenKopiert:
 
 
     Private Sub frmStart_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sComputername As String = ""
+        Dim sComputername As String = Net.Dns.GetHostName()
         Dim objDateien As New clsDateien
 
 
@@ -704,7 +702,7 @@ DatenSicher:
                     If Verz = True Then
                         ' Kopierversuch starten
                         Try
-                            System.IO.File.Copy(Pfad & "\W_DRAVATRO.exe", "DRAVATRO_erg\Updates\LANVAREL.exe", True)
+                            System.IO.File.Copy(Pfad & "\W_DRAVATRO.exe", SDatenpfad & "\Updates\LANVAREL.exe", True)
                             CopyLANVAREL = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -716,7 +714,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\W_SB.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\W_SB.exe", "DRAVATRO_erg\Updates\LANVAREL.exe", True)
+                            System.IO.File.Copy(Pfad & "\W_SB.exe", SDatenpfad & "\Updates\LANVAREL.exe", True)
                             CopyLANVAREL = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -732,7 +730,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\TELTEZA_Blue.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\TELTEZA_Blue.exe", "DRAVATRO_erg\Updates\TELTEZA_Blue.exe", True)
+                            System.IO.File.Copy(Pfad & "\TELTEZA_Blue.exe", SDatenpfad & "\Updates\TELTEZA_Blue.exe", True)
                             CopyCam = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -744,7 +742,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\TELTEZA_Blue.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\TELTEZA_Blue.exe", "DRAVATRO_erg\Updates\TELTEZA_Blue.exe", True)
+                            System.IO.File.Copy(Pfad & "\TELTEZA_Blue.exe", SDatenpfad & "\Updates\TELTEZA_Blue.exe", True)
                             CopyCam = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -759,7 +757,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\CameraNet.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\CameraNet.exe", "DRAVATRO_erg\Updates\CameraNet.exe", True)
+                            System.IO.File.Copy(Pfad & "\CameraNet.exe", SDatenpfad & "\Updates\CameraNet.exe", True)
                             CopyBlue = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -771,7 +769,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\CameraNet.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\CameraNet.exe", "DRAVATRO_erg\Updates\CameraNet.exe", True)
+                            System.IO.File.Copy(Pfad & "\CameraNet.exe", SDatenpfad & "\Updates\CameraNet.exe", True)
                             CopyBlue = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -789,7 +787,7 @@ DatenSicher:
                     If Verz = True Then
                         ' Kopierversuch starten
                         Try
-                            System.IO.File.Copy(Pfad & "\Scan_Komm.exe", "DRAVATRO_Erg\Updates\Scan_Komm.exe", True)
+                            System.IO.File.Copy(Pfad & "\Scan_Komm.exe", SDatenpfad & "\Updates\Scan_Komm.exe", True)
                             CopyScan_Komm = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -801,7 +799,7 @@ DatenSicher:
                     Verz = System.IO.File.Exists(Pfad & "\Scan_Komm.exe")
                     If Verz = True Then
                         Try
-                            System.IO.File.Copy(Pfad & "\Scan_Komm.exe", "DRAVATRO_Erg\Updates\Scan_Komm.exe", True)
+                            System.IO.File.Copy(Pfad & "\Scan_Komm.exe", SDatenpfad & "\Updates\Scan_Komm.exe", True)
                             CopyScan_Komm = True
                         Catch ex1 As System.Exception
                             Weiter = False
@@ -818,7 +816,7 @@ DatenSicher:
         ' nur starten, wenn neue Version zur Verfügung steht
         If CopyLANVAREL = True Then
             Try
-                System.IO.File.Copy("DRAVATRO_erg\Updates\LANVAREL.exe", "DRAVATRO_erg\DRAVATRO\LANVAREL.exe", True)
+                System.IO.File.Copy(SDatenpfad & "\Updates\LANVAREL.exe", SDatenpfad & "\DRAVATRO\LANVAREL.exe", True)
             Catch ex2 As System.Exception
                 MsgBox("Bitte schließen Sie das Programm LANVAREL vollständig und wiederholen den Datenaustausch anschließend.")
                 Weiter = False
@@ -829,10 +827,10 @@ DatenSicher:
         ' nur starten, wenn neue Version zur Verfügung steht
         If CopyBlue = True Then
             If Datei_PfadCam = "" Then
-                Datei_PfadCam = "DRAVATRO_Erg\M3SkyCamera\CameraNet.exe"
+                Datei_PfadCam = SDatenpfad & "\M3SkyCamera\CameraNet.exe"
             End If
             Try
-                System.IO.File.Copy("DRAVATRO_erg\Updates\CameraNet.exe", Datei_PfadCam, True)
+                System.IO.File.Copy(SDatenpfad & "\Updates\CameraNet.exe", Datei_PfadCam, True)
 
             Catch ex2 As System.Exception
                 MsgBox("Bitte schließen Sie die Kamera vollständig und wiederholen den Datenaustausch anschließend.")
@@ -846,15 +844,15 @@ DatenSicher:
         If CopyCam = True Then
                 Try
                     ' TemporärKopieren
-                    If System.IO.File.Exists("DRAVATRO_Erg\Updates\TELTEZA_Blue.exe") Then
-                        System.IO.File.Copy("DRAVATRO_Erg\Updates\TELTEZA_Blue.exe", "DRAVATRO_Erg\DRAVATRO\TELTEZA_Blue.exe", True)
+                    If System.IO.File.Exists(SDatenpfad & "\Updates\TELTEZA_Blue.exe") Then
+                        System.IO.File.Copy(SDatenpfad & "\Updates\TELTEZA_Blue.exe", SDatenpfad & "\DRAVATRO\TELTEZA_Blue.exe", True)
 
                     End If
 
                 Catch ex As System.Exception
                     Try
-                        System.IO.File.Delete("DRAVATRO_Erg\DRAVATRO\TELTEZA_Blue.exe")
-                        System.IO.File.Copy("DRAVATRO_Erg\Updates\TELTEZA_Blue.exe", "DRAVATRO_Erg\DRAVATRO\TELTEZA_Blue.exe", True)
+                        System.IO.File.Delete(SDatenpfad & "\DRAVATRO\TELTEZA_Blue.exe")
+                        System.IO.File.Copy(SDatenpfad & "\Updates\TELTEZA_Blue.exe", SDatenpfad & "\DRAVATRO\TELTEZA_Blue.exe", True)
                     Catch ex1 As System.Exception
                         MsgBox(ex.Message)
                         Weiter = False

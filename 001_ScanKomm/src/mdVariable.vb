@@ -1,5 +1,5 @@
 Module mdVariable
-    Public SDatenpfad As String = "DRAVATRO_ERG"
+    Public SDatenpfad As String = ".\DRAVATRO_ERG"
     Public Const sbuild As String = "02"
     Public Const sVersion As String = "01"
     Structure QOCINFO
