@@ -620,4 +620,32 @@ Partial Friend Class frm_usercontrol
         InternetAufraeumen(True, False, False, False)
         Cursor.Current = Cursors.Default
     End Sub
+
+    ''' <summary>
+    ''' True when the password and its repetition agree; the callers show their own message otherwise.
+    ''' </summary>
+    Private Function Check_Password(ByVal sPasswort1 As String, ByVal sPasswort2 As String) As Boolean
+        Check_Password = (sPasswort1 = sPasswort2)
+    End Function
+
+    ''' <summary>
+    ''' Checks the registration entries before the INSERT into user: company and login name filled,
+    ''' both passwords filled and equal, and txtLoeschen a number of months that fits del_month (TINYINT).
+    ''' </summary>
+    Private Function Check_Formular_Userregistrierung() As Boolean
+        Check_Formular_Userregistrierung = False
+        If Trim(txtKunde.Text) = "" Then
+            MessageBox.Show("Bitte füllen Sie das Feld Unternehmen", "Hinweis - Benutzerregistrierung")
+        ElseIf Trim(txtAnmeldung.Text) = "" Then
+            MessageBox.Show("Bitte füllen Sie das Feld Anmeldename", "Hinweis - Benutzerregistrierung")
+        ElseIf txtPasswort1.Text = "" Or txtPasswort2.Text = "" Then
+            MessageBox.Show("Das Feld für die Passworteingabe als auch der Passwortwiederholung muss ausgefüllt sein", "Hinweis - Benutzerregistrierung")
+        ElseIf Check_Password(txtPasswort1.Text, txtPasswort2.Text) = False Then
+            MessageBox.Show("Die Passworteingaben stimmen nicht überein", "Hinweis - Benutzerregistrierung")
+        ElseIf Not IsNumeric(txtLoeschen.Text) OrElse CDbl(txtLoeschen.Text) <> Int(CDbl(txtLoeschen.Text)) OrElse CDbl(txtLoeschen.Text) < 0 OrElse CDbl(txtLoeschen.Text) > 127 Then
+            MessageBox.Show("In dem Feld 'Berichte löschen nach' dürfen nur Zahlen von 0 bis 127 eingetragen werden.", "Hinweis - Benutzerregistrierung")
+        Else
+            Check_Formular_Userregistrierung = True
+        End If
+    End Function
 End Class
