@@ -641,4 +641,332 @@ weiter:
 
     End Sub
 
+    ''' <summary>
+    ''' Fills lstauswahl and ProjektD from lst_projekt.txt in file order (0 IDProjekt, 1 name,
+    ''' 2 AlleEinlesen True/False, optional). With sFilter, only projects whose name holds it.
+    ''' </summary>
+    Private Sub ListeProjekt(ByVal sDatei As String, ByVal sFilter As String)
+        Dim IAnzahl As Int64
+        Dim objReader As System.IO.StreamReader
+        Dim sLineFromFile As String
+        Dim MyFields(2) As Object
+
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        lstauswahl.Items.Clear()
+        lstauswahl.Tag = "Projekte"
+        lbUeberschrift.Text = "Projekt"
+        Erase ProjektD
+        objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
+        IAnzahl = 0
+
+        Do
+            sLineFromFile = objReader.ReadLine()
+            If IsNothing(sLineFromFile) Then
+                Exit Do
+            Else
+                MyFields = VB.Split(sLineFromFile, vbTab)
+                If sFilter = "" Or InStr(MyFields(1), sFilter) > 0 Then
+                    If IAnzahl = 0 Then
+                        ReDim ProjektD(0)
+                    Else
+                        ReDim Preserve ProjektD(IAnzahl) 'Anzahl vergrößern
+                    End If
+                    With ProjektD(IAnzahl)
+                        .IDProjekt = MyFields(0)
+                        .Projekt = MyFields(1)
+                        If UBound(MyFields) >= 2 Then .AlleEinlesen = MyFields(2) Else .AlleEinlesen = False
+                        .AktIndex = IAnzahl
+                    End With
+                    lstauswahl.Items.Insert(IAnzahl, MyFields(1))
+                    IAnzahl = IAnzahl + 1
+                End If
+            End If
+        Loop
+        objReader.Close()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Fills RaumD with the rooms of the site and project from lst_raum.txt (0 IDRaum, 1 name,
+    ''' 2 IDProjekt, 3 barcode of the first trap, 4 IDStandort, 5 IDGebaeude, 6 IDEbene, 7 level
+    ''' name). Without bNurDaten the rooms also fill lstauswahl as step "Raum". Public, because
+    ''' clsSchreiben.GebaeudeEbeneVonRaum loads the data through it.
+    ''' </summary>
+    Public Sub ListeRaum(ByVal sDatei As String, ByVal IdStandort As String, ByVal IdProjekt As String, ByVal bNurDaten As Boolean, ByVal sFilter As String)
+        Dim IAnzahl As Int64
+        Dim objReader As System.IO.StreamReader
+        Dim sLineFromFile As String
+        Dim MyFields(7) As Object
+
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        If bNurDaten = False Then
+            lstauswahl.Items.Clear()
+            lbUeberschrift.Text = "Raum"
+            lstauswahl.Tag = "Raum"
+            txtEingKontrolle.Text = "Raum"
+            Me.ReturnTasteSperren = True
+            Application.DoEvents()
+            Me.ReturnTasteSperren = False
+        End If
+        Erase RaumD
+        objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
+        IAnzahl = 0
+
+        Do
+            sLineFromFile = objReader.ReadLine()
+            If IsNothing(sLineFromFile) Then
+                Exit Do
+            Else
+                MyFields = VB.Split(sLineFromFile, vbTab)
+                If MyFields(4) = IdStandort And MyFields(2) = IdProjekt And (sFilter = "" Or InStr(MyFields(1), sFilter) > 0) Then
+                    If IAnzahl = 0 Then
+                        ReDim RaumD(0)
+                    Else
+                        ReDim Preserve RaumD(IAnzahl) 'Anzahl vergrößern
+                    End If
+                    With RaumD(IAnzahl)
+                        .IDRAUM = MyFields(0)
+                        .Raum = MyFields(1)
+                        .IDProjekt = MyFields(2)
+                        .SBArcode_ersteFalle = MyFields(3)
+                        .idStandort = MyFields(4)
+                        .IDGebaeude = MyFields(5)
+                        .IDEbene = MyFields(6)
+                        .sEbeneBez = MyFields(7)
+                        .AktIndex = IAnzahl
+                    End With
+                    If bNurDaten = False Then lstauswahl.Items.Insert(IAnzahl, MyFields(1))
+                    IAnzahl = IAnzahl + 1
+                End If
+            End If
+        Loop
+        objReader.Close()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Lists the levels of the site and project from lst_Raum.txt as step "Bereich": one entry per
+    ''' IDEbene (field 6) with the level name (field 7), in file order. RaumD holds the first room
+    ''' of each level, so list index and RaumD index stay equal.
+    ''' </summary>
+    Private Sub ListeEbene(ByVal sDatei As String, ByVal IdStandort As String, ByVal IdProjekt As String)
+        Dim IAnzahl As Int64
+        Dim objReader As System.IO.StreamReader
+        Dim sLineFromFile As String
+        Dim MyFields(7) As Object
+        Dim TMerker As String
+        TMerker = ";"
+
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        lstauswahl.Items.Clear()
+        lbUeberschrift.Text = "Bereich"
+        lstauswahl.Tag = "Bereich"
+        Erase RaumD
+        objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
+        IAnzahl = 0
+
+        Do
+            sLineFromFile = objReader.ReadLine()
+            If IsNothing(sLineFromFile) Then
+                Exit Do
+            Else
+                MyFields = VB.Split(sLineFromFile, vbTab)
+                If MyFields(4) = IdStandort And MyFields(2) = IdProjekt Then
+                    If InStr(TMerker, ";" & MyFields(6) & ";") = 0 Then
+                        TMerker = TMerker & MyFields(6) & ";"
+                        If IAnzahl = 0 Then
+                            ReDim RaumD(0)
+                        Else
+                            ReDim Preserve RaumD(IAnzahl) 'Anzahl vergrößern
+                        End If
+                        With RaumD(IAnzahl)
+                            .IDRAUM = MyFields(0)
+                            .Raum = MyFields(1)
+                            .IDProjekt = MyFields(2)
+                            .SBArcode_ersteFalle = MyFields(3)
+                            .idStandort = MyFields(4)
+                            .IDGebaeude = MyFields(5)
+                            .IDEbene = MyFields(6)
+                            .sEbeneBez = MyFields(7)
+                            .AktIndex = IAnzahl
+                        End With
+                        lstauswahl.Items.Insert(IAnzahl, MyFields(7))
+                        IAnzahl = IAnzahl + 1
+                    End If
+                End If
+            End If
+        Loop
+        objReader.Close()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Fills lstauswahl and STFallen from lst_falle.txt as step "Falle" of the set-up: the traps
+    ''' whose field 2 equals IDKoeder, or with bAlle every trap once.
+    ''' </summary>
+    Private Sub ListeFalle(ByVal sDatei As String, ByVal IDKoeder As String, ByVal bAlle As Boolean)
+        Dim IAnzahl As Int64
+        Dim objReader As System.IO.StreamReader
+        Dim sLineFromFile As String
+        Dim MyFields(2) As Object
+        Dim TMerker As String
+        TMerker = ";"
+
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        lstauswahl.Items.Clear()
+        lbUeberschrift.Text = "Falle"
+        lstauswahl.Tag = "Falle"
+        txtEingKontrolle.Text = "Falle"
+        Me.ReturnTasteSperren = True
+        Application.DoEvents()
+        Me.ReturnTasteSperren = False
+        Erase STFallen
+        objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
+        IAnzahl = 0
+
+        Do
+            sLineFromFile = objReader.ReadLine()
+            If IsNothing(sLineFromFile) Then
+                Exit Do
+            Else
+                MyFields = VB.Split(sLineFromFile, vbTab)
+                If IDKoeder = MyFields(2) Or bAlle = True Then
+                    If InStr(TMerker, ";" & MyFields(0) & ";") = 0 Or bAlle = False Then
+                        TMerker = TMerker & MyFields(0) & ";"
+                        If IAnzahl = 0 Then
+                            ReDim STFallen(0)
+                        Else
+                            ReDim Preserve STFallen(IAnzahl) 'Anzahl vergrößern
+                        End If
+                        With STFallen(IAnzahl)
+                            .IDFalle = MyFields(0)
+                            .FalleBez = MyFields(1)
+                            .idKoeder = MyFields(2)
+                            .AktIndex = IAnzahl
+                        End With
+                        lstauswahl.Items.Insert(IAnzahl, MyFields(1))
+                        IAnzahl = IAnzahl + 1
+                    End If
+                End If
+            End If
+        Loop
+        objReader.Close()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Fills lstauswahl and STKoederEingeschraenkt from lst_koeder.txt (0 IDKoeder, 1 name,
+    ''' 2 IDZielOrg, 3 default quantity, 4 unit): the baits whose field 2 equals IDZielorg, or with
+    ''' bAlle every bait once. In a control (bKontrolle) with setting 22 off, the answers "Nein",
+    ''' for the 2nd and 3rd bait "OK", and "Ja" (the station's bait) come first, as the steps ch1,
+    ''' ch10 and ch11 read them. The set-up (bKontrolle False) lists baits only; iKoederNr 1 to 3
+    ''' names its bait step.
+    ''' </summary>
+    Private Sub ListeKoederEingeschraenkt(ByVal sDatei As String, ByVal IDZielorg As String, ByVal bKontrolle As Boolean, ByVal bAlle As Boolean, ByVal b2Koeder As Boolean, ByVal b3Koeder As Boolean, ByVal iKoederNr As Integer)
+        Dim IAnzahl As Int64
+        Dim objReader As System.IO.StreamReader
+        Dim sLineFromFile As String
+        Dim MyFields(4) As Object
+        Dim TMerker As String
+        Dim sUeberschrift As String
+        Dim sKoederStation As String
+        TMerker = ";"
+
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+
+        lstauswahl.Items.Clear()
+        If bKontrolle = True Then
+            If STEinstellungen(22).chStatus = False Then sUeberschrift = "Köderwechsel" Else sUeberschrift = "Köder"
+            If b2Koeder = True Then
+                sUeberschrift = "2. " & sUeberschrift
+            ElseIf b3Koeder = True Then
+                sUeberschrift = "3. " & sUeberschrift
+            End If
+            lbUeberschrift.Text = sUeberschrift
+        Else
+            If iKoederNr = 2 Then
+                lbUeberschrift.Text = "2. Köder"
+                lstauswahl.Tag = "Koeder2"
+            ElseIf iKoederNr = 3 Then
+                lbUeberschrift.Text = "3. Köder"
+                lstauswahl.Tag = "Koeder3"
+            Else
+                lbUeberschrift.Text = "Köder"
+                lstauswahl.Tag = "Koeder"
+            End If
+            txtEingKontrolle.Text = "Koeder"
+            Me.ReturnTasteSperren = True
+            Application.DoEvents()
+            Me.ReturnTasteSperren = False
+        End If
+        Erase STKoederEingeschraenkt
+        IAnzahl = 0
+
+        If bKontrolle = True And STEinstellungen(22).chStatus = False Then
+            If b2Koeder = True Then
+                sKoederStation = SStationen(IndexLetzter_Kontrolleintrag).sKoederBez2
+            ElseIf b3Koeder = True Then
+                sKoederStation = SStationen(IndexLetzter_Kontrolleintrag).sKoederbez3
+            Else
+                sKoederStation = SStationen(IndexLetzter_Kontrolleintrag).sKoederBez
+            End If
+            ReDim STKoederEingeschraenkt(0)
+            STKoederEingeschraenkt(0).IDKoeder = "Nein"
+            STKoederEingeschraenkt(0).Koederbez = "Nein"
+            STKoederEingeschraenkt(0).AktIndex = 0
+            lstauswahl.Items.Insert(0, STKoederEingeschraenkt(0).Koederbez)
+            IAnzahl = 1
+            If b2Koeder = True Or b3Koeder = True Then
+                ReDim Preserve STKoederEingeschraenkt(1)
+                STKoederEingeschraenkt(1).IDKoeder = "OK"
+                STKoederEingeschraenkt(1).Koederbez = "OK"
+                STKoederEingeschraenkt(1).AktIndex = 1
+                lstauswahl.Items.Insert(1, STKoederEingeschraenkt(1).Koederbez)
+                IAnzahl = 2
+            End If
+            ReDim Preserve STKoederEingeschraenkt(IAnzahl)
+            STKoederEingeschraenkt(IAnzahl).IDKoeder = "Ja"
+            STKoederEingeschraenkt(IAnzahl).Koederbez = "Ja (" & sKoederStation & ")"
+            STKoederEingeschraenkt(IAnzahl).AktIndex = IAnzahl
+            lstauswahl.Items.Insert(IAnzahl, STKoederEingeschraenkt(IAnzahl).Koederbez)
+            IAnzahl = IAnzahl + 1
+        End If
+
+        objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
+        Do
+            sLineFromFile = objReader.ReadLine()
+            If IsNothing(sLineFromFile) Then
+                Exit Do
+            Else
+                MyFields = VB.Split(sLineFromFile, vbTab)
+                If IDZielorg = MyFields(2) Or bAlle = True Then
+                    If InStr(TMerker, ";" & MyFields(0) & ";") = 0 Or bAlle = False Then
+                        TMerker = TMerker & MyFields(0) & ";"
+                        If IAnzahl = 0 Then
+                            ReDim STKoederEingeschraenkt(0)
+                        Else
+                            ReDim Preserve STKoederEingeschraenkt(IAnzahl) 'Anzahl vergrößern
+                        End If
+                        With STKoederEingeschraenkt(IAnzahl)
+                            .IDKoeder = MyFields(0)
+                            .Koederbez = MyFields(1)
+                            .IDZielOrg = MyFields(2)
+                            .VorgMenge = MyFields(3)
+                            .sEinheit = MyFields(4)
+                            .AktIndex = IAnzahl
+                        End With
+                        lstauswahl.Items.Insert(IAnzahl, MyFields(1))
+                        IAnzahl = IAnzahl + 1
+                    End If
+                End If
+            End If
+        Loop
+        objReader.Close()
+        System.Windows.Forms.Cursor.Current = Cursors.Default
+    End Sub
+
 End Class
