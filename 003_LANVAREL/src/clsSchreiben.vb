@@ -314,7 +314,7 @@ daFehler:
             Rückgabe = ""
         Else
             For Each File In Liste
-                ds = Split(File, "\")
+                ds = Split(System.IO.Path.GetFileName(File), "\")
                 aFile = ds(UBound(ds))
 
                 ' Characters 1 to 4, 6 to 7 and 9 to 10 of the file name are rearranged to

@@ -84,7 +84,7 @@ Module mdVariable
 
 
     'Verzeichnis und Pfad
-    Public SDatenpfad As String = "DRAVATRO_ERG"
+    Public SDatenpfad As String = ".\DRAVATRO_ERG"
     Public SKameraPfad As String = "Program files\M3SkyCamera"
 
     'Datenspiecher
