@@ -526,6 +526,14 @@ FehlerbehandlungVonBefehlscmdVorgaenger_Click:
     Private Sub frmStart_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Beenden()
     End Sub
+    ''' <summary>
+    ''' Closing validates the fields in view, as Windows validates only the active one. Mono's Close
+    ''' validates every child, so the hidden, empty time and pause fields would refuse to let the
+    ''' program end.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return ValidateChildren(ValidationConstraints.Visible)
+    End Function
     Private Sub Beenden()
         Dim localKey As RegistryKey
         DeaktIstAktiv = True

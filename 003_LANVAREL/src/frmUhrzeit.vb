@@ -31,7 +31,7 @@ Public Class frmUhrzeit
         Try
             ' The relative paths are used as given. An existing Scan_Komm.exe is overwritten. A
             ' missing file or failed copy only shows a message, and scaling and logging still run.
-            If System.IO.File.Exists("DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
+            If System.IO.File.Exists(".\DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
                 System.IO.File.Copy("DRAVATRO_ERG\Updates\Scan_Komm.exe", "DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe", True)
 
             Else

@@ -1493,7 +1493,7 @@ Feherler:
 
         'Für beide
         Try
-            If System.IO.File.Exists("DRAVATRO_ERG\Updates\Scan_Komm.exe") = True Then
+            If System.IO.File.Exists(".\DRAVATRO_ERG\Updates\Scan_Komm.exe") = True Then
                 ' An existing target is overwritten. A failed copy is only shown to the user, and
                 ' startup continues.
                 System.IO.File.Copy("DRAVATRO_ERG\Updates\Scan_Komm.exe", "DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe", True)

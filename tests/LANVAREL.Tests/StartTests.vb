@@ -1,0 +1,134 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' The start of 003: Sub Main with frmUhrzeit and frmStart as the program joins them, and
+''' NeuStarten's three outcomes. INI.txt and Sonst_Einst.txt are written beside LANVAREL.exe (the
+''' test's folder), the lists into the data folder.
+''' </summary>
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly d As String
+    Private ReadOnly sExe As String = Path.GetDirectoryName(GetType(frmStart).Assembly.Location)
+    Private ReadOnly sAltCwd As String = Directory.GetCurrentDirectory()
+
+    Public Sub New()
+        d = Path.Combine(Path.GetTempPath(), "lvs_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(d, "DRAVATRO_ERG", "DS"))
+        Directory.CreateDirectory(Path.Combine(d, "DRAVATRO_ERG", "DRAVATRO"))
+        Directory.CreateDirectory(Path.Combine(d, "DRAVATRO_ERG", "Updates"))
+        Directory.SetCurrentDirectory(d)
+        SDatenpfad = ".\DRAVATRO_ERG"
+        Ini(d & "/DRAVATRO_ERG/DS")
+        File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "lst_mitarbeiter.txt"), "1" & vbTab & "Mueller, Hans" & vbLf & "2" & vbTab & "Schmidt, Anna" & vbTab & "" & vbTab & "7" & vbLf)
+        ' Sonst_Einst.txt: the program's defaults, but entry 22 (take over trap and baits) on.
+        Dim s As String = ""
+        For i As Integer = 0 To 27
+            s &= "ch" & i & vbTab & If(i = 15 Or i = 18, "0", If(i = 22, "True", "False")) & vbTab & "1" & vbLf
+        Next
+        File.WriteAllText(Path.Combine(sExe, "Sonst_Einst.txt"), s)
+    End Sub
+
+    Private Sub Ini(ByVal sDS As String)
+        File.WriteAllText(Path.Combine(sExe, "INI.txt"), "Name=WM01" & vbLf & "SyncPfad=" & d & vbLf & "DS=" & sDS & vbLf & "AnzDS=30" & vbLf & "GeraeteArt=WM ohne Scanner" & vbLf)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.SetCurrentDirectory(sAltCwd)
+        Kontrollerg = Nothing
+        AufstellenErg = Nothing
+        For Each n As String In {"INI.txt", "Sonst_Einst.txt", "Einstellungen.txt"}
+            File.Delete(Path.Combine(sExe, n))
+        Next
+        Directory.Delete(d, True)
+    End Sub
+
+    ''' <summary>Runs Sub Main; each idle turn clicks the given button of frmUhrzeit, then reads
+    ''' and closes frmStart. Returns frmStart's heading and list, or "" when it never showed.</summary>
+    Private Function MainLaufen(ByVal sKnopf As String) As String
+        Dim sGesehen As String = ""
+        Dim h As EventHandler = Sub(o, e)
+                                    For Each fo As Form In Application.OpenForms
+                                        If TypeOf fo Is frmUhrzeit AndAlso fo.Visible Then
+                                            CType(fo.Controls.Find(sKnopf, True)(0), Button).PerformClick()
+                                            Exit For
+                                        ElseIf TypeOf fo Is frmStart AndAlso fo.Visible Then
+                                            Dim f As frmStart = CType(fo, frmStart)
+                                            sGesehen = f.lbUeberschrift.Text & ":" & String.Join("|", f.lstauswahl.Items.Cast(Of Object))
+                                            fo.Close()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        AddHandler Application.Idle, h
+        UhrzeitOK = False
+        mdVariable.Main()
+        RemoveHandler Application.Idle, h
+        Return sGesehen
+    End Function
+
+    ' OK in frmUhrzeit: the helper program is copied, the start is logged, and frmStart runs with
+    ' the employee list.
+    <Fact>
+    Public Sub MainZeigtNachOKDieMitarbeiter()
+        File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "Updates", "Scan_Komm.exe"), "neu")
+        Assert.Equal("Mitarbeiter:Mueller, Hans|Schmidt, Anna", MainLaufen("cmdOK"))
+        Assert.Equal("neu", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "DRAVATRO", "Scan_Komm.exe")))
+        Assert.Contains("Programm wurde gestartet", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "Datum.txt")))
+    End Sub
+
+    ' "Datum/Uhrzeit stimmt nicht" ends the program without frmStart.
+    <Fact>
+    Public Sub MainEndetBeiFalscherUhrzeit()
+        Assert.Equal("", MainLaufen("Button1"))
+        Assert.Contains("abgebrochen", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "Datum.txt")))
+    End Sub
+
+    Private Shared Function NeuStarten(ByVal f As frmStart) As String
+        Dim args() As Object = {""}
+        GetType(frmStart).GetMethod("NeuStarten", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+        Return CStr(args(0))
+    End Function
+
+    ' Lists and paths there: INI.txt and the settings are read, the run's state is reset (with
+    ' entry 22 on, trap and baits count as taken over) and the employees are listed.
+    <Fact>
+    Public Sub NeuStartenMitListen()
+        Kontrollerg.sBarcode = "912345"
+        Kontrollerg.FalleUebernommen = False
+        Dim f As New frmStart
+        Assert.Equal("", NeuStarten(f))
+        Assert.Equal("WM ohne Scanner", WelchesGeraet)
+        Assert.Equal(d & "/DRAVATRO_ERG/DS", sDSPfad)
+        Assert.True(STEinstellungen(22).chStatus)
+        Assert.Equal(Chr(186), Kontrollerg.sBarcode)
+        Assert.True(Kontrollerg.FalleUebernommen)
+        Assert.Equal("Mitarbeiter", f.lstauswahl.Tag)
+        Assert.Equal(2, f.lstauswahl.Items.Count)
+        Assert.Equal("7", MitarbeiterD(1).IdVorlage)
+        Assert.Equal(22, File.ReadAllLines(Path.Combine(sExe, "Einstellungen.txt")).Length)
+        f.Dispose()
+    End Sub
+
+    ' Without the employee list the start reports "Listen" and lists nothing.
+    <Fact>
+    Public Sub NeuStartenOhneListen()
+        File.Delete(Path.Combine(d, "DRAVATRO_ERG", "lst_mitarbeiter.txt"))
+        Dim f As New frmStart
+        Assert.Contains("Listen", NeuStarten(f))
+        Assert.Equal(0, f.lstauswahl.Items.Count)
+        f.Dispose()
+    End Sub
+
+    ' A backup path from INI.txt that doesn't exist reports "Einstellungen"; the employees still
+    ' show, since the start goes on after the settings dialog.
+    <Fact>
+    Public Sub NeuStartenMitFalschemPfad()
+        Ini(d & "/fehlt")
+        Dim f As New frmStart
+        Assert.Contains("Einstellungen", NeuStarten(f))
+        Assert.Equal(2, f.lstauswahl.Items.Count)
+        f.Dispose()
+    End Sub
+
+End Class
