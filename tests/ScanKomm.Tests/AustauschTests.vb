@@ -36,7 +36,6 @@ Public Class AustauschTests
         Assert.Equal({Net.Dns.GetHostName(), "PC_A", "PC_B"}, f.cboIP.Items.Cast(Of String).ToArray())
         Assert.True(Directory.Exists(Path.Combine(Ordner, "DRAVATRO_ERG/DS_Listen")))
         Assert.True(Directory.Exists(Path.Combine(Ordner, "DRAVATRO_ERG/Updates")))
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -57,7 +56,6 @@ Public Class AustauschTests
         Beenden(f)
         f = Starten()
         Assert.Equal({Net.Dns.GetHostName(), "PC_C"}, f.cboIP.Items.Cast(Of String).ToArray())
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -79,7 +77,6 @@ Public Class AustauschTests
         Assert.Equal("2", Lesen("Scan_Erg/b2.jpg"))
         Assert.Equal("s", Lesen("Scan_Erg/Sign_1.jpg"))
         Assert.Equal({"computer.txt"}, Directory.GetFiles(Path.Combine(Ordner, "DRAVATRO_ERG"), "*", SearchOption.AllDirectories).Select(Function(n) Path.GetFileName(n)))
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -93,7 +90,6 @@ Public Class AustauschTests
         Assert.Equal("alt", Lesen("DRAVATRO_ERG/DS_Listen/lst_a.txt"))
         Assert.Equal("neu", Lesen("DRAVATRO_ERG/lst_a.txt"))
         Assert.Equal("b", Lesen("DRAVATRO_ERG/lst_b.txt"))
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -109,7 +105,6 @@ Public Class AustauschTests
         End Using
         Assert.Equal(Color.White, f.chList.BackColor)
         Assert.Equal("alt", Lesen("DRAVATRO_ERG/lst_a.txt"))
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -130,7 +125,6 @@ Public Class AustauschTests
         Assert.Equal("K2", Lesen("DRAVATRO_ERG/M3SkyCamera/CameraNet.exe"))
         Assert.Equal("B2", Lesen("DRAVATRO_ERG/DRAVATRO/TELTEZA_Blue.exe"))
         Assert.Equal("S3", Lesen("DRAVATRO_ERG/Updates/Scan_Komm.exe"))
-        Beenden(f)
     End Sub
 
     <Fact>
@@ -146,6 +140,5 @@ Public Class AustauschTests
         Assert.Equal(Color.White, f.lbUpdate.BackColor)
         Assert.Equal(Color.White, f.chList.BackColor)
         Assert.Empty(Directory.GetFiles(Path.Combine(Ordner, "DRAVATRO_ERG/DS_Listen")))
-        Beenden(f)
     End Sub
 End Class

@@ -25,6 +25,7 @@ Public MustInherit Class Umgebung
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Global.Scan_Komm.My.MyProject.Forms.frmStart = Nothing
         Environment.CurrentDirectory = Vorher
         Directory.Delete(Ordner, True)
     End Sub
