@@ -4,8 +4,10 @@
 ''' written here. The form's own private steps are called by reflection, as its buttons would.
 ''' </summary>
 Public Class ListenTests
+    Implements IDisposable
 
     Private ReadOnly d As String
+    Private ReadOnly sAlterPfad As String = SDatenpfad
 
     Public Sub New()
         d = Path.Combine(Path.GetTempPath(), "lv_" & Guid.NewGuid.ToString("N"))
@@ -14,6 +16,11 @@ Public Class ListenTests
         STEinstellungen = New SonstEinst(30) {}
         RaumD = Nothing
         ProjektD = Nothing
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SDatenpfad = sAlterPfad
+        Directory.Delete(d, True)
     End Sub
 
     Private Sub Datei(ByVal sName As String, ByVal ParamArray Zeilen() As String)
