@@ -720,7 +720,8 @@ fehler:
                 End If
                 ' chUVKW is hidden and is reset to unchecked on every pass.
                 chUVKW.CheckState = CheckState.Unchecked
-                If iIndex < istart Then
+                ' An entry that holds no setting gets its default, and so do the entries after it.
+                If mdVariable.STEinstellungen(iIndex).sNameSteuerelement = "" Then
                     If iIndex <> 27 Then
                         If iIndex <> 26 Then
                             If iIndex <> 25 Then
@@ -786,7 +787,7 @@ fehler:
                                 End If
                                 mdVariable.STEinstellungen(24).chStatus = False
                                 mdVariable.STEinstellungen(24).iTabPageIndex = 7
-                                mdVariable.STEinstellungen(24).sNameSteuerelement = "chListeAusblenden"
+                                mdVariable.STEinstellungen(24).sNameSteuerelement = "ckBefallKoederwechsel"
                             End If
                             mdVariable.STEinstellungen(25).chStatus = False
                             mdVariable.STEinstellungen(25).iTabPageIndex = 7

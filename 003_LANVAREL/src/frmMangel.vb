@@ -310,12 +310,19 @@ Public Class frmMangel
                         ' "Ja" one field earlier, so these two positions tell a done record from
                         ' an approval.
                         schreiben.DS_Schreiben(zNeueZeile, Fehlerhaft)
-                        ' Set on every confirmed write, whatever istEinzelauftrag is.
+                        ' Set on every confirmed write, whatever istEinzelauftrag is, on the
+                        ' entry's own station only; a site or room entry has none.
                         ' Datenvorhanden is set only in a single order.
-                        mdVariable.SStationen(mdVariable.IndexLetzter_Kontrolleintrag).IstErledigt_Einzelauftrag = True
-                        If istEinzelauftrag = True Then
-                            mdVariable.SStationen(mdVariable.IndexLetzter_Kontrolleintrag).Datenvorhanden = True
-                        End If
+                        Dim iSt As Integer = 0
+                        Do While mdVariable.MaengelMassnDE(Index).IDFalleGeb <> "" AndAlso iSt <= UBound(mdVariable.SStationen)
+                            If mdVariable.SStationen(iSt).id = mdVariable.MaengelMassnDE(Index).IDFalleGeb Then
+                                mdVariable.SStationen(iSt).IstErledigt_Einzelauftrag = True
+                                If istEinzelauftrag = True Then
+                                    mdVariable.SStationen(iSt).Datenvorhanden = True
+                                End If
+                            End If
+                            iSt = iSt + 1
+                        Loop
                         Try
                             schreiben.DS_SchreibenProtokoll("Änderungen wurden geschrieben " & zNeueZeile, "Mangel")
                         Catch ex As Exception

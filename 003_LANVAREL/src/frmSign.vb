@@ -22,9 +22,30 @@ Partial Public Class frmSign
             ' ties each file to its job.
             strDatei = SDatenpfad & "\Unterschriften\" & "Sign_" & Format(Now, "yyyy_MM_dd_HH_mm_ss") & "_" & Start_sIDFuerBild & ".jpg"
             Bild = Me.PictureBox1.Image
-            Bild.Save(strDatei, System.Drawing.Imaging.ImageFormat.Jpeg)
+            ' Saved through a file stream, which finds the path as the other file calls do (Mono's
+            ' image library would take the backslashes of a path as part of the name).
+            Dim fs As New System.IO.FileStream(strDatei, System.IO.FileMode.Create)
+            Bild.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg)
+            fs.Close()
         Else
             MsgBox("Die Unterschrift kann nicht gespeichert werden. Es ist keine Zuordnung möglich.")
+        End If
+    End Sub
+
+    Private Sub pictureBox1_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
+        lastpoint.X = e.X
+        lastpoint.Y = e.Y
+    End Sub
+
+    ''' <summary>
+    ''' While the button is down each move draws a line from the last position to the new one.
+    ''' </summary>
+    Private Sub pictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
+        If e.Button = MouseButtons.Left Then
+            gr.DrawLine(stift, lastpoint.X, lastpoint.Y, e.X, e.Y)
+            lastpoint.X = e.X
+            lastpoint.Y = e.Y
+            PictureBox1.Refresh()
         End If
     End Sub
 
@@ -37,6 +58,7 @@ Partial Public Class frmSign
         Try
 
             'Bitmap wegräumen
+            gr.Dispose()
             bmp = Nothing
             lastpoint = Nothing
             stift = Nothing
@@ -50,7 +72,7 @@ Partial Public Class frmSign
     Private Sub frmSign_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim Aktuell As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
-        Dim SApp_Path As String = Aktuell.Substring(1, Aktuell.LastIndexOf("\"))
+        Dim SApp_Path As String = Aktuell.Substring(1, Aktuell.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
 
         Dim W, H As Integer
 
@@ -63,6 +85,8 @@ Partial Public Class frmSign
 
         bmp = New Bitmap(W, H)
         gr = Graphics.FromImage(bmp)    'initialisert Device-Context von bmp
+        mybrush = New SolidBrush(Color.White)   'weißer Hintergrund
+        stift = New Pen(Color.Black, 2)     'schwarzer Stift für die Unterschrift
         PictureBox1.Image = bmp       'zeigt bmp in picturebox an
         PictureBox1.Refresh()    're-draw picturebox weil Bitmap noch schwarz
         gr.FillRectangle(mybrush, 0, 0, W, H) 'füllt bmp Rechteck
