@@ -466,6 +466,8 @@ Public Class clsDbStatements
 
                     If MitZuordnung = True Then
                         strSQL = "UPDATE user_zuordnung SET user_zuordnung.pass_admin = '" & sPAsswort & "';"
+                        cmUpdate.CommandText = strSQL
+                        cmUpdate.ExecuteNonQuery()
                     End If
 
                     cMYSqlVerb.MySQLDBSchliessen()

@@ -132,10 +132,10 @@ Public Class frmStart
         Dim UebergabeParameter As String
         UebergabeParameter = ""
         If UebergabeParameter = "" Then
-            path = IO.Path.GetDirectoryName([System].Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+            path = IO.Path.GetDirectoryName([System].Reflection.Assembly.GetExecutingAssembly.Location)
             path = path & "\Internet\Internet_Upload.txt"
-            ' CodeBase is a file URI, and after GetDirectoryName it starts with "file:\". Cutting
-            ' those 6 characters leaves a plain local path.
+            ' Location is a plain local path (CodeBase, a file URI, gave "file:/dir" under Mono); a
+            ' leading "file:\" would still be cut.
             If Strings.Left(path, 6) = "file:\" Then
                 path = Strings.Right(path, Len(path) - 6)
             End If
@@ -285,7 +285,7 @@ Public Class frmStart
 
     Private Sub UploadDatenLöschenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UploadDatenLöschenToolStripMenuItem.Click
         Dim path As String
-        path = IO.Path.GetDirectoryName([System].Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        path = IO.Path.GetDirectoryName([System].Reflection.Assembly.GetExecutingAssembly.Location)
         path = path & "\Internet\Internet_UploadIG.txt"
         If Strings.Left(path, 6) = "file:\" Then
             path = Strings.Right(path, Len(path) - 6)

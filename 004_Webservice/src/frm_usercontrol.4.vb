@@ -388,7 +388,7 @@ Partial Friend Class frm_usercontrol
 	End Function
 	
 	
-	Private Sub txtPasswort1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) 
+	Private Sub txtPasswort1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtPasswort1.KeyPress
 		Dim KeyCode As Short = Asc(eventArgs.KeyChar)
 		
 		' In the Windows-1252 code page, Asc gives 196/228 for Ä/ä, 214/246 for Ö/ö, 220/252 for
@@ -403,7 +403,7 @@ Partial Friend Class frm_usercontrol
 		End If
 	End Sub
 	
-	Private Sub txtPasswort2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) 
+	Private Sub txtPasswort2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtPasswort2.KeyPress
 		Dim KeyCode As Short = Asc(eventArgs.KeyChar)
 		
 		If KeyCode = 228 Or KeyCode = 196 Or KeyCode = 246 Or KeyCode = 214 Or KeyCode = 252 Or KeyCode = 220 Or KeyCode = 223 Then
@@ -420,7 +420,7 @@ Partial Friend Class frm_usercontrol
 		IstGeandert = True
 	End Sub
 	
-	Private Sub txtloeschen_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) 
+	Private Sub txtloeschen_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtLoeschen.KeyPress
 		Dim KeyCode As Short = Asc(eventArgs.KeyChar)
 		' Only digits and backspace (Chr(8)) pass. Every other key is dropped.
 		If InStr("1234567890" & Chr(8), CStr(Chr(KeyCode))) = 0 Then KeyCode = 0
@@ -438,7 +438,7 @@ Partial Friend Class frm_usercontrol
 		lbHilfe.Text = "Die Daten der Berichte werden nach einem bestimmten Zeitraum gelöscht. Geben Sie hier an, nach welcher Zeit die Berichte gelöscht werden sollen. Die Dokumente bleiben hiervon unberührt."
 	End Sub
 	
-    Private Sub txtloeschen_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) 
+    Private Sub txtloeschen_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles txtLoeschen.Validating
 		Dim Cancel As Boolean = eventArgs.Cancel
 		' An empty field defaults to 36, which is months according to the txtLoeschen help text.
 		' Cancelling on a non-numeric value keeps focus in the field.
