@@ -68,6 +68,7 @@ Public Class AuswahlMassn
     ''' </summary>
     Private Sub AuswahlMassn_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         sMassnahmeFuerMassn = ""
+        IstKontrolle = False
     End Sub
 
     Private Sub AuswahlMassn_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -76,7 +76,7 @@ Public Class frmAdresse
         Kontrollerg.Strasse = Trim(Me.txtStrasse.Text)
         Kontrollerg.PLZ = Trim(Me.txtPLZ.Text)
         Kontrollerg.Ort = Trim(Me.txtOrt.Text)
-        Kontrollerg.sBEfall = Kontrollerg.sBEfall = oWS.StarkerBEfallAusDatei
+        Kontrollerg.sBEfall = oWS.StarkerBEfallAusDatei
         'vor dem Schließen diese Adresse als lezte verwendete Adresse abspeichern
         LetzteAdresse.sAnrede = Trim(Me.cboAnrede.Text)
         LetzteAdresse.sVorname = Trim(Me.txtVorname.Text)

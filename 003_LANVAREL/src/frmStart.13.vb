@@ -259,17 +259,15 @@ Partial Public Class frmStart
 				If lbUeberschrift.Text = "Standort-Bem." Then
 					If txtBemerkung.Text = "" Then
 						VorhBemerkung = ""
-						' With no text, DS22 carries the site id and one empty field, one field
-						' fewer than the filled case below.
-						If cSchreib.DS_Schreiben("DS22" & vbTab & Start_IDStandort.ToString & vbTab & vbTab & Format(Now, "dd.MM.yyyy HH:mm:ss"), tempvar) = False Then
+						' With no text, DS22 carries project, site, an empty text and the time.
+						If cSchreib.DS_Schreiben("DS22" & vbTab & Start_idProjekt.ToString & vbTab & Start_IDStandort.ToString & vbTab & vbTab & Format(Now, "dd.MM.yyyy HH:mm:ss"), tempvar) = False Then
 							DeaktIstAktiv = True
 							MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", Microsoft.VisualBasic.MsgBoxStyle.Critical)
 							DeaktIstAktiv = False
 						End If
 					Else
-						
+						VorhBemerkung = txtBemerkung.Text
 						If cSchreib.DS_Schreiben("DS22" & vbTab & Start_idProjekt.ToString & vbTab & Start_IDStandort.ToString & vbTab & txtBemerkung.Text & vbTab & Format(Now(), "dd.MM.yyyy HH:mm:ss"), tempvar) = False Then
-							VorhBemerkung = txtBemerkung.Text
 							DeaktIstAktiv = True
 							MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", Microsoft.VisualBasic.MsgBoxStyle.Critical)
 							DeaktIstAktiv = False

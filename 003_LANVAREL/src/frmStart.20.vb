@@ -536,6 +536,11 @@ FehlerbehandlungVonBefehlscmdVorgaenger_Click:
     End Function
     Private Sub Beenden()
         Dim localKey As RegistryKey
+        ' Application.Exit raises Closing again, which calls Beenden; once is enough (Mono's
+        ' Application.Exit, unlike Windows', doesn't guard against this).
+        Static bBeendet As Boolean
+        If bBeendet Then Exit Sub
+        bBeendet = True
         DeaktIstAktiv = True
         ' On the M3 device, the side key value RightDownKey is written as 0 on exit. A missing key
         ' is only created.

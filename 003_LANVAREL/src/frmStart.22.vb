@@ -158,19 +158,17 @@ Partial Public Class frmStart
         ElseIf lbUeberschrift.Text = "Standort-Bem." Then
             If txtBemerkung.Text = "" Then
                 VorhBemerkung = ""
-                ' For an empty remark the DS22 record holds the site ID, an empty text field and
-                ' the time, with no project ID. The filled form below holds project, site, text
-                ' and time.
-                If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_IDStandort.ToString & Chr(9) & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
+                ' For an empty remark the DS22 record holds project, site, an empty text field
+                ' and the time, like the filled form below.
+                If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_idProjekt.ToString & Chr(9) & Start_IDStandort.ToString & Chr(9) & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
                     DeaktIstAktiv = True
                     MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", MsgBoxStyle.Critical)
                     DeaktIstAktiv = False
                 End If
             Else
+                ' VorhBemerkung keeps the text to show next time; the text box is cleared.
+                VorhBemerkung = txtBemerkung.Text
                 If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_idProjekt.ToString & Chr(9) & Start_IDStandort.ToString & Chr(9) & txtBemerkung.Text & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
-                    ' VorhBemerkung keeps the text only when the write fails; the text box is
-                    ' cleared either way.
-                    VorhBemerkung = txtBemerkung.Text
                     DeaktIstAktiv = True
                     MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", MsgBoxStyle.Critical)
                     DeaktIstAktiv = False
@@ -317,15 +315,14 @@ Partial Public Class frmStart
         ElseIf lbUeberschrift.Text = "Bemerkung" And Not SWelcheKette = "Aufstellen" Then
             If txtBemerkung.Text = "" Then
                 VorhBemerkung = ""
-                If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_IDStandort.ToString & Chr(9) & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
+                If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_idProjekt.ToString & Chr(9) & Start_IDStandort.ToString & Chr(9) & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
                     DeaktIstAktiv = True
                     MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", MsgBoxStyle.Critical)
                     DeaktIstAktiv = False
                 End If
             Else
-
+                VorhBemerkung = txtBemerkung.Text
                 If cSchreib.DS_Schreiben("DS22" & Chr(9) & Start_idProjekt.ToString & Chr(9) & Start_IDStandort.ToString & Chr(9) & txtBemerkung.Text & Chr(9) & Format(Now, "dd.MM.yyyy HH:mm:ss"), ok) = False Then
-                    VorhBemerkung = txtBemerkung.Text
                     DeaktIstAktiv = True
                     MsgBox("Die Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", MsgBoxStyle.Critical)
                     DeaktIstAktiv = False

@@ -128,7 +128,7 @@ Partial Public Class frmStart
                                         ' infestation is neither idBesterBefall nor "0". This
                                         ' branch leaves the current selection as it is and fills
                                         ' only the year and quantity.
-                                        If STEinstellungen(24).chStatus And Not Kontrollerg.sBEfall = idBesterBefall And _
+                                        If STEinstellungen(24).chStatus And Not Kontrollerg.sBEfall = CStr(idBesterBefall) And _
                                          Not Kontrollerg.sBEfall = "0" Then   'Wenn Restfallen zu kontrollieren sind
                                             Koeder = SStationen(IndexLetzter_Kontrolleintrag).IdKoeder1
                                             Call cSchreib.KoederEinheitVorgSuchenausDatei(Koeder, Jahr, AnzKoeder)
@@ -153,7 +153,7 @@ Partial Public Class frmStart
                                     ' room inspection, which takes the first bait in the list
                                     ' instead of the station's bait.
                                     If Not STEinstellungen(22).chStatus Then      'Raumkontrolle ?
-                                        If STEinstellungen(24).chStatus And Not Kontrollerg.sBEfall = idBesterBefall And _
+                                        If STEinstellungen(24).chStatus And Not Kontrollerg.sBEfall = CStr(idBesterBefall) And _
                                          Not Kontrollerg.sBEfall = "0" Then   'Wenn Restfallen zu kontrollieren sind
                                             lstauswahl.SelectedIndex = 1
                                             Koeder = SStationen(IndexLetzter_Kontrolleintrag).IdKoeder1  'alten Koedername wieder

@@ -166,10 +166,12 @@ Partial Public Class frmStart
 
     ''' <summary>
     ''' True: the step is chosen in lstauswahl. False: it is typed or scanned into txtHinweis and
-    ''' the list takes no input. The focus code elsewhere tests lstauswahl.Enabled for this.
+    ''' the list is put away, so OKKlicken takes the text branches (Barcode, Verarbeiten) rather
+    ''' than the list. The focus code elsewhere tests lstauswahl.Enabled for this.
     ''' </summary>
     Private Sub ListBoxAktivieren(ByVal bAktiv As Boolean)
         lstauswahl.Enabled = bAktiv
+        lstauswahl.Visible = bAktiv
     End Sub
 
 #End Region

@@ -1,0 +1,241 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' The field jobs of frmStart, from the login to the end of the day, on the stand-in lists of
+''' stubs/DRAVATRO_ERG. The form is the program's default instance, shown as Sub Main shows it;
+''' the technician's input goes through its controls (list choice and Enter, text and Enter, menu
+''' items). Message boxes and dialogs are answered by an idle handler; each test checks the record
+''' that lands in the day's result file.
+''' </summary>
+Public Class FeldTests
+    Implements IDisposable
+
+    Private ReadOnly d As String
+    Private ReadOnly sExe As String = Path.GetDirectoryName(GetType(frmStart).Assembly.Location)
+    Private ReadOnly sAltCwd As String = Directory.GetCurrentDirectory()
+    Private ReadOnly sErg As String
+    Private f As frmStart
+    ''' <summary>Texts of the message boxes shown, in order.</summary>
+    Private ReadOnly Meldungen As New List(Of String)
+    ''' <summary>Answers to the next message boxes (button texts); none: the first button.</summary>
+    Private ReadOnly Antworten As New Queue(Of String)
+    ''' <summary>Work done on the next dialog form that shows (other than a message box).</summary>
+    Private Dialog As Action(Of Form)
+
+    Public Sub New()
+        d = Path.Combine(Path.GetTempPath(), "lvf_" & Guid.NewGuid.ToString("N"))
+        Dim sStubs As String = Path.Combine(sAltCwd, "..", "..", "..", "..", "..", "stubs")
+        Directory.CreateDirectory(Path.Combine(d, "DRAVATRO_ERG", "Ergebnisse", "Kontrolle"))
+        Directory.CreateDirectory(Path.Combine(d, "DRAVATRO_ERG", "DS"))
+        For Each s As String In Directory.GetFiles(Path.Combine(sStubs, "DRAVATRO_ERG"))
+            File.Copy(s, Path.Combine(d, "DRAVATRO_ERG", Path.GetFileName(s)))
+        Next
+        sErg = Path.Combine(d, "DRAVATRO_ERG", "Ergebnisse", "2025_01_02_08_00_00.txt")
+        File.WriteAllText(sErg, "")
+        File.WriteAllText(Path.Combine(sExe, "INI.txt"), "Name=WM01" & vbLf & "SyncPfad=" & d & vbLf & "DS=" & d & "/DRAVATRO_ERG/DS" & vbLf & "AnzDS=30" & vbLf & "GeraeteArt=WM ohne Scanner" & vbLf)
+        File.Copy(Path.Combine(sStubs, "LANVAREL", "Sonst_Einst.txt"), Path.Combine(sExe, "Sonst_Einst.txt"), True)
+        File.Delete(Path.Combine(sExe, "Einstellungen.txt"))
+        Directory.SetCurrentDirectory(d)
+        SDatenpfad = ".\DRAVATRO_ERG"
+        AddHandler Application.Idle, AddressOf Leerlauf
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If f IsNot Nothing AndAlso Not f.IsDisposed Then f.Dispose()
+        RemoveHandler Application.Idle, AddressOf Leerlauf
+        Directory.SetCurrentDirectory(sAltCwd)
+        For Each n As String In {"INI.txt", "Sonst_Einst.txt", "Einstellungen.txt", "ID.txt", "KM.txt"}
+            File.Delete(Path.Combine(sExe, n))
+        Next
+        Directory.Delete(d, True)
+    End Sub
+
+    ''' <summary>Answers message boxes and hands other dialogs to Dialog (none: noted and closed).</summary>
+    Private Sub Leerlauf(ByVal sender As Object, ByVal e As EventArgs)
+        For Each fo As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not fo.Visible OrElse fo Is f Then Continue For
+            If fo.GetType.Name = "MessageBoxForm" Then
+                Meldungen.Add(CStr(fo.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fo)))
+                Dim sKnopf As String = If(Antworten.Count > 0, Antworten.Dequeue, "")
+                Dim k = fo.Controls.OfType(Of Button).Where(Function(b) sKnopf = "" OrElse b.Text = sKnopf).OrderBy(Function(b) b.Left).First
+                k.PerformClick()
+            ElseIf Dialog IsNot Nothing Then
+                Dim a As Action(Of Form) = Dialog
+                Dialog = Nothing
+                a(fo)
+            Else
+                Meldungen.Add("[" & fo.GetType.Name & "]")
+                fo.Close()
+            End If
+            Exit For
+        Next
+    End Sub
+
+    ''' <summary>Sets entry n of Sonst_Einst.txt before the start.</summary>
+    Private Sub Einstellung(ByVal n As Integer, ByVal sWert As String)
+        Dim sDatei As String = Path.Combine(sExe, "Sonst_Einst.txt")
+        Dim z() As String = File.ReadAllLines(sDatei)
+        Dim t() As String = z(n).Split(vbTab)
+        z(n) = t(0) & vbTab & sWert & vbTab & t(2)
+        File.WriteAllLines(sDatei, z)
+    End Sub
+
+    Private Sub Starten()
+        f = LANVAREL.My.MyProject.Forms.frmStart
+        f.Show()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Presses the key on the control: KeyDown, then KeyUp unless KeyDown took the key.</summary>
+    Private Shared Sub Taste(ByVal c As Control, ByVal k As Keys)
+        Dim e As New KeyEventArgs(k)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        If Not e.Handled Then GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Chooses the list entry and presses Enter on the list.</summary>
+    Private Sub Waehle(ByVal sEintrag As String)
+        Dim i As Integer = f.lstauswahl.Items.IndexOf(sEintrag)
+        Assert.True(i >= 0, sEintrag & " fehlt in " & Liste())
+        f.lstauswahl.SelectedIndex = i
+        Taste(f.lstauswahl, Keys.Enter)
+    End Sub
+
+    ''' <summary>Types the text into txtHinweis and presses Enter there.</summary>
+    Private Sub Tippe(ByVal sText As String)
+        f.txtHinweis.Text = sText
+        Taste(f.txtHinweis, Keys.Enter)
+    End Sub
+
+    Private Function Liste() As String
+        Return f.lbUeberschrift.Text & ":" & String.Join("|", f.lstauswahl.Items.Cast(Of Object))
+    End Function
+
+    ''' <summary>The records of the day's file that start with the type.</summary>
+    Private Function Saetze(ByVal sTyp As String) As String()
+        Return File.ReadAllLines(sErg).Where(Function(z) z.StartsWith(sTyp & vbTab)).ToArray
+    End Function
+
+    ''' <summary>Employee Mueller, project Stadtwerke Nord, site Klaerwerk: the menu.</summary>
+    Private Sub Anmelden()
+        Starten()
+        Waehle("Mueller, Hans")
+        Waehle("Stadtwerke Nord")
+        Waehle("Klaerwerk")
+    End Sub
+
+    ' Login: the employee writes DS0, the site DS1 (project, time, site, device); then the menu.
+    <Fact>
+    Public Sub Anmeldung()
+        Anmelden()
+        Dim ds0() As String = Saetze("DS0")(0).Split(vbTab)
+        Assert.Equal("1", ds0(1))
+        Dim ds1() As String = Saetze("DS1")(0).Split(vbTab)
+        Assert.Equal("100|10|WM01", ds1(1) & "|" & ds1(3) & "|" & ds1(4))
+        Assert.Contains("deaktiviert", String.Join("|", Meldungen))
+        Assert.Equal("Menü", f.lbUeberschrift.Text)
+    End Sub
+
+    ' Control: DS20, then the station's barcode (prefix digit and barcode) leads through the
+    ' steps in the order of Einstellungen.txt; Speichern writes DS2.
+    <Fact>
+    Public Sub Kontrolle()
+        Anmelden()
+        Waehle("Kontrolle")
+        Assert.Equal("DS20" & vbTab & "Kontrolle", Saetze("DS20")(0))
+        Tippe("912345")
+        Waehle("Fang")
+        Assert.Equal("Köderwechsel", f.lbUeberschrift.Text)
+        Waehle("Rattenkoeder")
+        Waehle("beschaedigt")
+        Waehle("Tuer offen")
+        Assert.Equal("Maßnahme", f.lbUeberschrift.Text)
+        Waehle("Koeder nachgelegt")
+        Assert.Equal("Barcodetausch", f.lbUeberschrift.Text)
+        Tippe("955555")
+        Waehle("Ja (Koederbox)")
+        Assert.Equal("Koordinaten", f.lbUeberschrift.Text)
+        Tippe("N51E7")
+        Tippe("4")
+        Waehle("Maus")
+        Assert.Equal("Speichern", f.lbUeberschrift.Text)
+        Waehle("Ja")
+        Dim z() As String = Saetze("DS2")(0).Split(vbTab)
+        Assert.Equal("1|1000|100|912345|10|6002|300|2|955555|Ja|N51E7|4|7002|2|500|Ja", String.Join("|", {z(1), z(2), z(3), z(5), z(6), z(8), z(11), z(12), z(13), z(14), z(15), z(16), z(17), z(18), z(19), z(20)}))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+    End Sub
+
+    ' A UV lamp (a "Fangfalle" station): "UV" on the infestation step, the counts per pest,
+    ' tube and tray; DS5 carries the counts.
+    <Fact>
+    Public Sub UVLampe()
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("912347")
+        Assert.Equal("UV", f.cmdAlle.Text)
+        f.cmdAlle.PerformClick()
+        Assert.Equal("Ratte", f.lbUeberschrift.Text)
+        Tippe("3")
+        Tippe("")
+        Tippe("5")
+        Assert.Equal("Röhrenwechsel", f.lbUeberschrift.Text)
+        Waehle("Roehre gewechselt")
+        Waehle("Ja")
+        ' Then the control's steps as set, each taken as offered, and Speichern.
+        Do Until f.lbUeberschrift.Text = "Speichern"
+            If f.lstauswahl.Visible Then Taste(f.lstauswahl, Keys.Enter) Else Tippe(f.txtHinweis.Text)
+        Loop
+        Waehle("Ja")
+        Dim z() As String = Saetze("DS5")(0).Split(vbTab)
+        Assert.Equal("1|912347|3|0|5|501|Ja", String.Join("|", {z(1), z(2), z(3), z(4), z(5), z(12), z(14)}))
+        Assert.Equal("912347", Saetze("DS2")(0).Split(vbTab)(5))
+    End Sub
+
+    ' Set-up: room, barcode, pest, bait, trap, station number (the next free one offered),
+    ' coordinates, remark, Speichern: DS3.
+    <Fact>
+    Public Sub Aufstellen()
+        Anmelden()
+        Waehle("Aufstellen")
+        Waehle("Pumpenhaus")
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        Tippe("912399")
+        Waehle("Ratte")
+        Waehle("Rattenkoeder")
+        Waehle("Koederbox")
+        Assert.Equal("Stationsnr.", f.lbUeberschrift.Text)
+        Assert.Equal("3", f.txtHinweis.Text)
+        Tippe("7")
+        Tippe("N50E8")
+        Assert.Equal("Bemerkung", f.lbUeberschrift.Text)
+        Tippe("")
+        Waehle("Ja")
+        Dim z() As String = Saetze("DS3")(0).Split(vbTab)
+        Assert.Equal("1|100|1000|912399|7|N50E8|7001|300|400|Ja|10|2", String.Join("|", {z(1), z(2), z(3), z(4), z(6), z(7), z(8), z(9), z(10), z(11), z(12), z(14)}))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+    End Sub
+
+    ' Site remark: menu "Standortbemerkung", the text and OK write DS22 (project, site, text).
+    <Fact>
+    Public Sub Standortbemerkung()
+        Anmelden()
+        Waehle("Standortbemerkung")
+        Assert.Equal("Standort-Bem.", f.lbUeberschrift.Text)
+        f.txtBemerkung.Text = "Tor zu"
+        f.cmdOK.PerformClick()
+        Dim z() As String = Saetze("DS22")(0).Split(vbTab)
+        Assert.Equal("100|10|Tor zu", z(1) & "|" & z(2) & "|" & z(3))
+        Assert.Equal("Menü", f.lbUeberschrift.Text)
+        ' Next time the saved remark shows; cleared, DS22 carries project, site and no text.
+        Waehle("Standortbemerkung")
+        Assert.Equal("Tor zu", f.txtBemerkung.Text)
+        f.txtBemerkung.Text = ""
+        f.cmdOK.PerformClick()
+        z = Saetze("DS22")(1).Split(vbTab)
+        Assert.Equal("100|10|", z(1) & "|" & z(2) & "|" & z(3))
+        Waehle("Standortbemerkung")
+        Assert.Equal("", f.txtBemerkung.Text)
+    End Sub
+
+End Class
