@@ -108,6 +108,11 @@ Public Class FeldTests
         Taste(f.txtHinweis, Keys.Enter)
     End Sub
 
+    ''' <summary>The menu item "Überspringen" / "Neu starten" (a private field of frmStart).</summary>
+    Private Function Weiter() As MenuItem
+        Return CType(GetType(frmStart).GetProperty("mnuWeiter", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), MenuItem)
+    End Function
+
     Private Function Liste() As String
         Return f.lbUeberschrift.Text & ":" & String.Join("|", f.lstauswahl.Items.Cast(Of Object))
     End Function
@@ -234,6 +239,133 @@ Public Class FeldTests
         f.cmdOK.PerformClick()
         z = Saetze("DS22")(1).Split(vbTab)
         Assert.Equal("100|10|", z(1) & "|" & z(2) & "|" & z(3))
+        Waehle("Standortbemerkung")
+        Assert.Equal("", f.txtBemerkung.Text)
+    End Sub
+
+    ' Batch numbers (setting 21): frmChargen opens after the site; bait and batch give DS26.
+    <Fact>
+    Public Sub Chargen()
+        Einstellung(21, "True")
+        Dialog = Sub(fo)
+                     Dim c As frmChargen = CType(fo, frmChargen)
+                     c.cboKoeder.SelectedIndex = 0
+                     c.txtChargennr.Text = "CH-17"
+                     c.cmdSpeichern.PerformClick()
+                 End Sub
+        Anmelden()
+        Dim z() As String = Saetze("DS26")(0).Split(vbTab)
+        Assert.Equal("100|10|CH-17|300", z(1) & "|" & z(2) & "|" & z(3) & "|" & z(5))
+        Assert.Contains("Chargen festlegen", f.lstauswahl.Items.Cast(Of String))
+    End Sub
+
+    ' A text that starts with a letter searches the station numbers and opens frmInfo; a number
+    ' that no station carries gives the code's message; neither writes a record.
+    <Fact>
+    Public Sub SucheUndUnbekannterBarcode()
+        Anmelden()
+        Waehle("Kontrolle")
+        Meldungen.Clear()
+        Tippe("S2")
+        Assert.Equal("[frmInfo]", String.Join("|", Meldungen))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        Meldungen.Clear()
+        Tippe("999999")
+        Assert.Equal("Der Barcode wurde nicht gefunden", String.Join("|", Meldungen))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        Assert.Empty(Saetze("DS2"))
+    End Sub
+
+    ' The prefix digit is dropped and leading zeros after it are ignored; the barcode without
+    ' its prefix loses its first digit and matches no station.
+    <Fact>
+    Public Sub BarcodePraefix()
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("90012345")
+        Assert.Equal("Befall", f.lbUeberschrift.Text)
+        Assert.Equal("90012345", Kontrollerg.sBarcode)
+        f.mnuBack.PerformClick()
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        Meldungen.Clear()
+        Tippe("12345")
+        Assert.Equal("Der Barcode wurde nicht gefunden", String.Join("|", Meldungen))
+    End Sub
+
+    ' "Überspringen" leaves a step as it is; "Zurück" goes back a step.
+    <Fact>
+    Public Sub UeberspringenUndZurueck()
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("912345")
+        Waehle("Fang")
+        Waehle("Rattenkoeder")
+        Assert.Equal("Fallenzustand", f.lbUeberschrift.Text)
+        f.mnuBack.PerformClick()
+        Assert.Equal("Köderwechsel", f.lbUeberschrift.Text)
+        Waehle("Nein")
+        Assert.Equal("Fallenzustand", f.lbUeberschrift.Text)
+        Assert.Equal("Überspringen", Weiter.Text)
+        Weiter.PerformClick()
+        Assert.Equal("Mangel", f.lbUeberschrift.Text)
+        Do Until f.lbUeberschrift.Text = "Speichern"
+            Weiter.PerformClick()
+        Loop
+        Waehle("Ja")
+        Dim z() As String = Saetze("DS2")(0).Split(vbTab)
+        Assert.Equal("Nein|º|º", z(11) & "|" & z(12) & "|" & z(18))
+    End Sub
+
+    ' The steps follow Einstellungen.txt: here the station number first, then the bait, the
+    ' others off.
+    <Fact>
+    Public Sub ReihenfolgeAusEinstellungen()
+        Dim z As New List(Of String) From {"Kontrolle" & vbTab & "ch8" & vbTab & "0" & vbTab & "true" & vbTab & "Platznummer",
+                                           "Kontrolle" & vbTab & "ch1" & vbTab & "1" & vbTab & "true" & vbTab & "Köderwechsel"}
+        For Each c As String In {"ch2", "ch3", "ch4", "ch5", "ch6", "ch7", "ch9", "ch10", "ch11"}
+            z.Add("Kontrolle" & vbTab & c & vbTab & z.Count & vbTab & "false" & vbTab & c)
+        Next
+        For i As Integer = 1 To 11
+            z.Add("KontrolleAufstellen" & vbTab & "ch" & i & vbTab & (i - 1) & vbTab & "true" & vbTab & "ch" & i)
+        Next
+        File.WriteAllLines(Path.Combine(sExe, "Einstellungen.txt"), z)
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("912345")
+        Waehle("Fang")
+        Assert.Equal("Stationsnr.", f.lbUeberschrift.Text)
+        Tippe("5")
+        Assert.Equal("Köderwechsel", f.lbUeberschrift.Text)
+        Waehle("Nein")
+        Assert.Equal("Speichern", f.lbUeberschrift.Text)
+    End Sub
+
+    ' A later start on the same day re-reads the day (VorhandeneDatenwiedereinlesen): a
+    ' controlled station counts as scanned, and the site's last remark shows again.
+    <Fact>
+    Public Sub TagWiedereinlesen()
+        Anmelden()
+        Waehle("Standortbemerkung")
+        f.txtBemerkung.Text = "Tor zu"
+        f.cmdOK.PerformClick()
+        Waehle("Kontrolle")
+        Tippe("912345")
+        Waehle("Kein Befall")
+        Waehle("Ja")
+        f.Dispose()
+        Anmelden()
+        Waehle("Standortbemerkung")
+        Assert.Equal("Tor zu", f.txtBemerkung.Text)
+        f.txtBemerkung.Text = ""
+        f.cmdOK.PerformClick()
+        Waehle("Kontrolle")
+        Meldungen.Clear()
+        Antworten.Enqueue("Yes")
+        Tippe("912345")
+        Assert.Equal("Der Barcode wurde bereits gescannt. Abbrechen?", String.Join("|", Meldungen))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        f.Dispose()
+        Anmelden()
         Waehle("Standortbemerkung")
         Assert.Equal("", f.txtBemerkung.Text)
     End Sub
