@@ -276,13 +276,14 @@ Public Class FeldTests
         Assert.Empty(Saetze("DS2"))
     End Sub
 
-    ' The prefix digit is dropped and leading zeros after it are ignored; the barcode without
-    ' its prefix loses its first digit and matches no station.
+    ' The prefix digit is dropped and leading zeros after it are ignored (typed, then OK); the
+    ' barcode without its prefix loses its first digit and matches no station.
     <Fact>
     Public Sub BarcodePraefix()
         Anmelden()
         Waehle("Kontrolle")
-        Tippe("90012345")
+        f.txtHinweis.Text = "90012345"
+        f.cmdOK.PerformClick()
         Assert.Equal("Befall", f.lbUeberschrift.Text)
         Assert.Equal("90012345", Kontrollerg.sBarcode)
         f.mnuBack.PerformClick()
