@@ -142,6 +142,21 @@ Public Class FeldTests
         Assert.Equal("Menü", f.lbUeberschrift.Text)
     End Sub
 
+    ' As the settings say, the site opens the pest restriction (its check box) and the site's
+    ' open defects (setting 16; a defect of the site itself) before the menu.
+    <Fact>
+    Public Sub AnmeldungMitEinschraenkungUndMaengeln()
+        Einstellung(16, "True")
+        File.AppendAllText(Path.Combine(d, "DRAVATRO_ERG", "WM_Mangel.txt"), "901" & vbTab & "100" & vbTab & vbTab & vbTab & "Zaun offen" & vbTab & "1" & vbTab & "0" & vbTab & "01.01.2025" & vbTab & "10" & vbLf)
+        Starten()
+        Waehle("Mueller, Hans")
+        Waehle("Stadtwerke Nord")
+        f.chEinschraenken.Checked = True
+        Waehle("Klaerwerk")
+        Assert.Equal("[Einschränkungen]|Für dieses Projekt existieren deaktivierte Stationen.|[frmMangel]", String.Join("|", Meldungen))
+        Assert.Equal("Menü", f.lbUeberschrift.Text)
+    End Sub
+
     ' Control: DS20, then the station's barcode (prefix digit and barcode) leads through the
     ' steps in the order of Einstellungen.txt; Speichern writes DS2.
     <Fact>
