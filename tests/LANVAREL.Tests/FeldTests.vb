@@ -332,6 +332,38 @@ Public Class FeldTests
         Assert.Equal("Nein|º|º", z(11) & "|" & z(12) & "|" & z(18))
     End Sub
 
+    ' What a step requires: a barcode of two characters, a count up to 9999, a new barcode of three
+    ' characters, a set-up barcode of two; each gives the code's message and writes nothing.
+    <Fact>
+    Public Sub Pflichtangaben()
+        Anmelden()
+        Waehle("Kontrolle")
+        Meldungen.Clear()
+        Tippe("9")
+        Assert.StartsWith("Wenn der Barcode nicht gescannt werden kann", Meldungen(0))
+        Tippe("912347")
+        Tippe("10000")
+        Assert.Equal("Der Eintrag darf die Zahl 9999 nicht übersteigen.", Meldungen(1))
+        Assert.Equal("Befall", f.lbUeberschrift.Text)
+        Waehle("Fang")
+        Do Until f.lbUeberschrift.Text = "Barcodetausch"
+            Weiter.PerformClick()
+        Loop
+        Tippe("95")
+        Assert.Equal("Der Barcode muss mindestens 3 Zeichen haben.", Meldungen(2))
+        Assert.Equal("Barcodetausch", f.lbUeberschrift.Text)
+        Assert.Empty(Saetze("DS2"))
+        f.mnuBack.PerformClick()
+        Do Until f.lbUeberschrift.Text = "Menü"
+            f.mnuBack.PerformClick()
+        Loop
+        Waehle("Aufstellen")
+        Waehle("Pumpenhaus")
+        Tippe("9")
+        Assert.Equal("Der Barcode ist zu kurz.", Meldungen(3))
+        Assert.Equal("Barcode", f.lbUeberschrift.Text)
+    End Sub
+
     ' The steps follow Einstellungen.txt: here the station number first, then the bait, the
     ' others off.
     <Fact>
