@@ -159,7 +159,7 @@ Fehler:
         '                       werden in Datei "INI.txt" geschrieben
         '################################################################################
 
-        Dim sSubPfad As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim sSubPfad As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sSubPfad = sSubPfad & "\INI.txt"
 
         If System.IO.File.Exists(sSubPfad) = True Then
@@ -203,7 +203,7 @@ Fehler:
         ' Löschen der Datei,
         ' falls existent
         ' und neu beschreiben.
-        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sSubPfad = sSubPfad & "\Sonst_Einst.txt"
 
         di = New System.IO.DirectoryInfo(sSubPfad)
@@ -274,7 +274,7 @@ Fehler:
         For iDateideklaration = 0 To Ordner.Length - 1
             dDatei = Ordner(iDateideklaration)
 
-            DSD = Split(dDatei, "\")
+            DSD = Split(System.IO.Path.GetFileName(dDatei), "\")
             dDateiEndung = DSD(UBound(DSD))
 
             ' Names shorter than 10 characters cannot carry the date and are skipped.
@@ -329,7 +329,7 @@ Fehler:
         Dim nID As Long = 0
         Dim sSubPfad As String
 
-        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sSubPfad = sSubPfad & "\ID.txt"
 
         If System.IO.File.Exists(sSubPfad) = False Then

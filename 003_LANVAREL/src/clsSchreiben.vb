@@ -36,7 +36,7 @@ Public Class clsSchreiben
             Do
 
                 If Dateivorhanden(AktuelleDatei) = True Then
-                    Dim ar() As Object = Split(AktuelleDatei, "\")
+                    Dim ar() As Object = Split(System.IO.Path.GetFileName(AktuelleDatei), "\")
                     sSammelDateiname = ar(UBound(ar))
                     Exit Do
                 End If
@@ -944,7 +944,7 @@ daFehler:
         Dim oCultInf As Globalization.CultureInfo = New Globalization.CultureInfo("de-DE")
         Dim sPfad As String
         Dim strBinPfad As String
-        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = strBinPfad & "\KM.txt"
         ' KM.txt lives beside the executable and is replaced on every call, so it only ever holds
         ' the last mileage and time.
@@ -1544,7 +1544,7 @@ Anmelden:
 
                 ' This method reads no SDatenpfad key, so SDatenpfad is assigned here only when a
                 ' device is first registered.
-                SDatenpfad = "\DRAVATRO_ERG"
+                SDatenpfad = ".\DRAVATRO_ERG"
                 sKameraPfad = "\DRAVATRO_ERG\M3SkyCamera"
                 sDSPfad = "Storage Card\DS"
                 pAnzDS = 30
@@ -1576,7 +1576,7 @@ Fehler:
         Dim strBinPfad As String
         Dim oCultInf As Globalization.CultureInfo = New Globalization.CultureInfo("de-DE")
         sPfad = ""
-        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = strBinPfad & "\KM.txt"
         If System.IO.File.Exists(sPfad) = True Then
             reader = New System.IO.StreamReader(sPfad)

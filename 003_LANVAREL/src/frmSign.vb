@@ -71,7 +71,7 @@ Partial Public Class frmSign
 
     Private Sub frmSign_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim Aktuell As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
+        Dim Aktuell As String = System.Reflection.Assembly.GetExecutingAssembly().Location
         Dim SApp_Path As String = Aktuell.Substring(1, Aktuell.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
 
         Dim W, H As Integer

@@ -38,7 +38,7 @@ Partial Public Class frmStart
         EinstInst = New clsEinstellungen
         ' The Bluetooth menu depends on TELTEZA_Blue.exe lying beside the program, and WLAN likewise
         ' on Scan_Komm.exe. The re-read menu is disabled either way.
-        sVollkommdatei = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) + "\" + "TELTEZA_Blue.exe"
+        sVollkommdatei = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\" + "TELTEZA_Blue.exe"
         KeinAktivieren = True ' aktuell nur zum filtern während der Test-Phase
         ' sDatei is examined after this call. Only text containing "Listen" or "Einstellungen"
         ' stops the normal start.
@@ -51,7 +51,7 @@ Partial Public Class frmStart
             Me.mnuNeuEinlesen.Enabled = False
         End If
 
-        sVollkommdatei = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) + "\" + "Scan_Komm.exe"
+        sVollkommdatei = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\" + "Scan_Komm.exe"
 
         If System.IO.File.Exists(sVollkommdatei) Then
             Me.mnuWLAN.Enabled = True

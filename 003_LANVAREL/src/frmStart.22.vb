@@ -400,7 +400,7 @@ Partial Public Class frmStart
 
         Dim prc As New System.Diagnostics.Process
         Dim clsSound As New clssound
-        Dim aDir As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim aDir As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         aDir += "\Beep.wav"
         clsSound.Play(aDir)
         If TimerZaehler > 0 Then
@@ -542,7 +542,7 @@ Partial Public Class frmStart
                 Else
                     txtHinweis.Focus()
                 End If
-                Dim datei As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+                Dim datei As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
                 datei += "\TELTEZA_Blue.exe"
                 DeaktIstAktiv = True

@@ -20,7 +20,7 @@ Partial Public Class frmStart
                 Else
                     txtHinweis.Focus()
                 End If
-                Dim sFileName As String = "DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe"
+                Dim sFileName As String = ".\DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe"
                 ' If the sync tool is missing, nothing starts and no message appears.
                 If File.Exists(sFileName) Then
                     DeaktIstAktiv = True
@@ -504,7 +504,7 @@ Partial Public Class frmStart
     Private Sub mnuWLAN_Click(sender As Object, e As EventArgs) Handles mnuWLAN.Click
         ' The menu requires the copy under DRAVATRO_ERG\Updates, while WLANAbgleichstarten launches the
         ' one under DRAVATRO_ERG\DRAVATRO. Beenden runs even if the last entry could not be written.
-        If File.Exists("DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
+        If File.Exists(".\DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
             'abmelden
             DeaktIstAktiv = True
             WLANAbgleichstarten()
