@@ -113,7 +113,7 @@ Public Class clsBilderSpeichern
                     If iAnzahl > 0 Then
                         For Each sDatei As String In sDateien
                             ' The last segment after "\" is the file name.
-                            asplitstringOrdner = Split(sDatei, "\")
+                            asplitstringOrdner = Split(sDatei, IO.Path.DirectorySeparatorChar)
                             sListenName = asplitstringOrdner(UBound(asplitstringOrdner))
 
                             If ListDateiSchreiben(sDatei, idVorlage, sListenName, idTechniker) = True Then
@@ -241,7 +241,7 @@ Public Class clsBilderSpeichern
                 If iAnzahl > 0 Then
                     For Each tstrsicherungsdatei As String In sDatei
                         'Zurücksetzen der Variablen, Prüfung ob noch gefüllt
-                        asplitstring = Split(tstrsicherungsdatei, "\")
+                        asplitstring = Split(tstrsicherungsdatei, IO.Path.DirectorySeparatorChar)
                         sDateiName = asplitstring(UBound(asplitstring))
 
                         sFehler = ""
@@ -555,6 +555,7 @@ Public Class clsBilderSpeichern
                     ' When a row with the same scanner name, file name, size and type already
                     ' exists, nothing is inserted and the function still returns True. The caller
                     ' then archives the file as if it had been uploaded.
+                    iSize = FileLen(sPfad)
                     If EintragVorhanden(sScannerName, sDateiName, iSize, styp, sPruefFehler) = False Then
                         sr = New FileStream(sPfad, FileMode.Open, FileAccess.Read)
                         iSize = sr.Length
@@ -1120,7 +1121,7 @@ Public Class clsBilderSpeichern
                 If iAnzahl > 0 Then
                     For Each strDateiListe As String In sList
                         iZaehler1 = 0
-                        asplitstring = Split(strDateiListe, "\")
+                        asplitstring = Split(strDateiListe, IO.Path.DirectorySeparatorChar)
                         sListenName = asplitstring(UBound(asplitstring))
 
                         ' "inakt" is tested first, so "WM_fallegeb_inakt3.txt" belongs to the
@@ -1259,7 +1260,7 @@ Public Class clsBilderSpeichern
                 sList = IO.Directory.GetFiles(sListenPfad, "*.*", SearchOption.TopDirectoryOnly)
                 If Not IsNothing(sList) Then
                     For Each xdatei As String In sList
-                        asplitstring = Split(xdatei, "\")
+                        asplitstring = Split(xdatei, IO.Path.DirectorySeparatorChar)
                         sListenName = asplitstring(UBound(asplitstring))
                         ' Every file of a group with new content is deleted, including part 0. The
                         ' merged file then takes the base name.
@@ -1630,7 +1631,7 @@ Public Class clsBilderSpeichern
     End Function
 
     Public Sub New()
-        SpFad_Temp = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) 'Pfad in dem sich das Programm befindet
+        SpFad_Temp = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) 'Pfad in dem sich das Programm befindet
         SErgebnisPfad = "" 'Pfad der Sicherungsdateien
         sListenPfad = ""
         iProgress = 0

@@ -231,7 +231,7 @@ Public Class clsDbStatements
             SQL_Techniker = False
         End Try
     End Function
-    Public Function SQL_Techniker_Loeschen(ByVal idTechniker As Long, ByVal sFehler As String, ByRef iFehlernummer As Integer) As Boolean
+    Public Function SQL_Techniker_Loeschen(ByVal idTechniker As Long, ByRef sFehler As String, ByRef iFehlernummer As Integer) As Boolean
         '//Technikerdaten aus Liste löschen.
         Dim sSQL As String = ""
         Try
@@ -241,7 +241,7 @@ Public Class clsDbStatements
                 ElseIf idTechniker = 0 Then
                     sSQL = "DELETE FROM listen WHERE id_techniker = 0;"
                 Else
-                    sSQL = "delete FROM listen WHERE idtechniker = " & idTechniker & ";"
+                    sSQL = "delete FROM listen WHERE id_techniker = " & idTechniker & ";"
 
                 End If
                 Dim commandDB As MySqlCommand = cMYSqlVerb.cmysqlConn.CreateCommand()
@@ -377,7 +377,7 @@ Public Class clsDbStatements
             Vorlagen_Loeschen = False
         End Try
     End Function
-    Public Function Liste_Techniker_Loeschen(ByVal sFehler As String, ByRef iFehlernummer As Integer) As Boolean
+    Public Function Liste_Techniker_Loeschen(ByRef sFehler As String, ByRef iFehlernummer As Integer) As Boolean
         '//Alle Tchnikerdaten löschen. 
         Dim sSQL As String = ""
         Try
@@ -400,7 +400,7 @@ Public Class clsDbStatements
             Liste_Techniker_Loeschen = False
         End Try
     End Function
-    Public Function AlleListen_Loeschen(ByVal sFehler As String, ByRef iFehlernummer As Integer) As Boolean
+    Public Function AlleListen_Loeschen(ByRef sFehler As String, ByRef iFehlernummer As Integer) As Boolean
         '//alle Daten in der Tabelle "Listen" löschen. 
         Dim sSQL As String = ""
         Try

@@ -217,7 +217,7 @@ Module mdTools
         'Geben Sie den Pfad und den Dateinamen der Datei, die Sie laden wollen, an
 
         Dim pfad As String = System.IO.Path.GetDirectoryName( _
-          System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+          System.Reflection.Assembly.GetExecutingAssembly.Location)
         If VB.Left(pfad, 6) = "file:\" Then
             pfad = Right(pfad, Len(pfad) - 6)
         End If
