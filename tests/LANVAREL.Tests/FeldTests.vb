@@ -186,6 +186,35 @@ Public Class FeldTests
         Assert.Equal("Barcode", f.lbUeberschrift.Text)
     End Sub
 
+    ' Single order: "00" on a site that allows it, an area, the address (frmAdresse), then
+    ' measure and defect with OK; the address takes the strong infestation, which the measure
+    ' sets to "0"; DS2 carries the address.
+    <Fact>
+    Public Sub Einzelauftrag()
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("00")
+        Assert.Equal("Bereich:Erdgeschoss|Keller", Liste())
+        Dialog = Sub(fo)
+                     Dim a As frmAdresse = CType(fo, frmAdresse)
+                     a.txtName.Text = "Meier" : a.txtStrasse.Text = "Hauptstr. 1" : a.txtPLZ.Text = "53111" : a.txtOrt.Text = "Bonn"
+                     a.cmdOK.PerformClick()
+                 End Sub
+        f.cmdOK.PerformClick()
+        Assert.Equal("Maßnahme:Koeder nachgelegt", Liste())
+        Assert.Equal("6004", Kontrollerg.sBEfall)
+        f.cmdOK.PerformClick()
+        Assert.Equal("Mangel", f.lbUeberschrift.Text)
+        f.lstauswahl.SelectedIndex = 1
+        f.cmdOK.PerformClick()
+        Assert.Equal("Speichern", f.lbUeberschrift.Text)
+        ' The save opens frmSign (the customer's signature; its own screen, tested elsewhere).
+        Dialog = Sub(fo) fo.Close()
+        Record.Exception(Sub() f.cmdOK.PerformClick())
+        Dim z() As String = Saetze("DS2")(0).Split(vbTab)
+        Assert.Equal("1000|00|0|2|500|Meier|Hauptstr. 1|53111|Bonn", String.Join("|", {z(2), z(5), z(8), z(18), z(19), z(35), z(36), z(37), z(38)}))
+    End Sub
+
     ' A UV lamp (a "Fangfalle" station): "UV" on the infestation step, the counts per pest,
     ' tube and tray; DS5 carries the counts.
     <Fact>
@@ -256,6 +285,45 @@ Public Class FeldTests
         Assert.Equal("100|10|", z(1) & "|" & z(2) & "|" & z(3))
         Waehle("Standortbemerkung")
         Assert.Equal("", f.txtBemerkung.Text)
+    End Sub
+
+    ' The day with km (setting 17): login with km (DS0, DS1), pause from the menu (DS25), site
+    ' logoff with km (DS23, back to the projects), "Ende" with km (DS24, the program ends).
+    <Fact>
+    Public Sub TagMitKm()
+        Einstellung(17, "True")
+        Starten()
+        f.txtKM.Text = "1000"
+        Waehle("Mueller, Hans")
+        Waehle("Stadtwerke Nord")
+        f.txtKM.Text = "1001"
+        Waehle("Klaerwerk")
+        Assert.Equal("1000", Saetze("DS0")(0).Split(vbTab)(3))
+        Assert.Equal("1001", Saetze("DS1")(0).Split(vbTab)(5))
+        Dim z() As String
+        f.cmdKontrolle.PerformClick()
+        Assert.Equal("Pause", f.lbUeberschrift.Text)
+        f.cboPausendauer.Text = "45"
+        f.cmdOK.PerformClick()
+        z = Saetze("DS25")(0).Split(vbTab)
+        Assert.Equal("1|45", z(1) & "|" & z(3))
+        Assert.Equal("Menü", f.lbUeberschrift.Text)
+        ' The site still has stations without data: the question is answered Yes.
+        Antworten.Enqueue("Yes")
+        Waehle("Standort abmelden")
+        Assert.Equal("Stdort abm.", f.lbUeberschrift.Text)
+        f.txtKM.Text = "1002"
+        f.cmdOK.PerformClick()
+        z = Saetze("DS23")(0).Split(vbTab)
+        Assert.Equal("100|10|1002|Nein|1", String.Join("|", {z(1), z(2), z(4), z(5), z(6)}))
+        Assert.Equal("Projekt", f.lbUeberschrift.Text)
+        f.cmdErgebnis.PerformClick()
+        Assert.Equal("Arbeitsende", f.lbUeberschrift.Text)
+        f.txtKM.Text = "1003"
+        f.cmdOK.PerformClick()
+        z = Saetze("DS24")(0).Split(vbTab)
+        Assert.Equal("1|1003|Nein", String.Join("|", {z(1), z(3), z(4)}))
+        Assert.True(f.IsDisposed)
     End Sub
 
     ' Batch numbers (setting 21): frmChargen opens after the site; bait and batch give DS26.
