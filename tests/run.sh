@@ -5,7 +5,7 @@ set -u
 cd "$(dirname "$0")/.."
 export LANG=de_DE.UTF-8 MONO_IOMAP=all
 dotnet build Programme.slnx -v q -nologo || exit 1
-runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+runner=$(ls ${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 total=0; failed=0; skipped=0; rc=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   out=$(cd "$(dirname "$dll")" && timeout 1500 xvfb-run -a mono "$runner" "$(basename "$dll")" -parallel none -noshadow 2>&1)
