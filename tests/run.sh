@@ -8,7 +8,7 @@ dotnet build Programme.slnx -v q -nologo || exit 1
 runner=$(ls ${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 total=0; failed=0; skipped=0; rc=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
-  out=$(cd "$(dirname "$dll")" && timeout 1500 xvfb-run -a mono "$runner" "$(basename "$dll")" -parallel none -noshadow 2>&1)
+  out=$(cd "$(dirname "$dll")" && timeout 1500 xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono "$runner" "$(basename "$dll")" -parallel none -noshadow 2>&1)
   [ $? -eq 0 ] || rc=1
   echo "$out"
   line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
