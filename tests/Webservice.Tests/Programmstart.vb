@@ -69,6 +69,6 @@ Friend Module Programmstart
 
     ''' <summary>The tables of the mode "update" exist (it is run once, closing itself with "Ja").</summary>
     Public Sub UpdateAusgefuehrt()
-        If Abfrage("SHOW TABLES LIKE 'techniker'") Is Nothing Then Starten(Verbindung & "ºupdate", "Ja")
+        If Abfrage("SHOW TABLES LIKE 'user_zuordnung'") Is Nothing Then Starten(Verbindung & "ºupdate", "Ja")
     End Sub
 End Module
