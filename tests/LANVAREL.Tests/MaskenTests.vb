@@ -245,6 +245,26 @@ Public Class MaskenTests
         Assert.Empty(Meldungen)
     End Sub
 
+    ' The settings show a step and a setting that are on as ticked boxes; a click switches each
+    ' off, and the closed dialog keeps them off.
+    <Fact>
+    Public Sub EinstellungenKaestchenSchalten()
+        Sonst("1111111111111110001100000010")
+        Dim f As frmStart = Start()
+        Dim sVorher As String = ""
+        Im(Of frmEinstKontrolle)(Sub(fo)
+                                     sVorher = fo.ch2.CheckState.ToString & "|" & fo.chReihenfolgezwang.CheckState.ToString
+                                     For Each c As CheckBox In {fo.ch2, fo.chReihenfolgezwang}
+                                         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+                                     Next
+                                     fo.Close()
+                                 End Sub)
+        f.mnuBack.PerformClick()
+        Assert.Equal("Checked|Checked", sVorher)
+        Assert.False(Kontrolleintraege.Single(Function(k) k.sName = "ch2").KontrAktiviert)
+        Assert.False(STEinstellungen(19).chStatus)
+    End Sub
+
     ' "Erg.": the day is re-read and counted, for the site and (menu) for the whole project.
     <Fact>
     Public Sub ErgebnisZaehlt()
