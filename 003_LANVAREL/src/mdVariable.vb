@@ -866,8 +866,9 @@ Module mdVariable
     End Function
 
     ''' <summary>
-    ''' Both outputs are "" when the task is not found, and the first match wins. IDAufgabe is
-    ''' compared as a number, so "007" matches 7.
+    ''' Both outputs are "" when the task is not found; every row of the task counts, so an
+    ''' approval and a later done row give both "Ja". IDAufgabe is compared as a number, so "007"
+    ''' matches 7.
     ''' </summary>
     Public Sub MangelAenderung(ByVal idAufgabe As Integer, ByRef IstGenehmigt As String, ByRef IstErledigt As String)
         Dim i As Integer
@@ -880,9 +881,8 @@ Module mdVariable
             While i <> UBound(VorhMaengel) + 1
                 If Not IsNothing(VorhMaengel(i).IDAufgabe) Then
                     If CDbl(VorhMaengel(i).IDAufgabe) = idAufgabe Then
-                        IstGenehmigt = VorhMaengel(i).IstGenehmigt
-                        IstErledigt = VorhMaengel(i).IstErledigt
-                        Exit While
+                        If VorhMaengel(i).IstGenehmigt = "Ja" Then IstGenehmigt = "Ja"
+                        If VorhMaengel(i).IstErledigt = "Ja" Then IstErledigt = "Ja"
                     End If
                 End If
                 i = i + 1

@@ -414,6 +414,22 @@ Public Class MaskenTests
         Assert.DoesNotContain(SStationen, Function(s) s.IstErledigt_Einzelauftrag)
     End Sub
 
+    ' After a restart the day's DS21 records are re-read: the measure approved and then done
+    ' stays done, and the site offers only the open defect.
+    <Fact>
+    Public Sub MassnahmeBleibtNachNeustartErledigt()
+        Sonst("1111111111111110101000000010")
+        File.WriteAllText(sTag, Replace("DS21|901|02.01.2024 10:00:00|Ja|Keine Angabe|1" & vbCrLf & "DS21|901|02.01.2024 10:05:00|Keine Angabe|Ja|1|1|||320" & vbCrLf, "|", vbTab))
+        Dim f As frmStart = Start()
+        Dim sTitel As String = ""
+        Im(Of frmMangel)(Sub(fo)
+                             sTitel = fo.lbTitel.Text & ":" & fo.txtBez.Text
+                             fo.cmdAbrrechen.PerformClick()
+                         End Sub)
+        StandortWaehlen(f)
+        Assert.Equal("Mangel (1 Eintrag):Tuer schliesst nicht", sTitel)
+    End Sub
+
     ' The site choice with batch numbers on: bait and batch give DS26.
     <Fact>
     Public Sub ChargeSchreiben()
