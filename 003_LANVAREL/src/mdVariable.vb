@@ -1072,12 +1072,12 @@ Module mdVariable
         'Neuen einzelauftrag anlegen
         If sSBarcode = "00" Then
             ' A new single order is only allowed when EinzAuftragStandortOK is set for the current
-            ' site. Otherwise the user is told and False is returned.
+            ' site. Otherwise the user is told (not while re-reading) and False is returned.
             If EinzAuftragStandortOK = False Then
                 ' DeaktIstAktiv is held True only while the message box is open. The same bracket
                 ' is used around every message in this module.
                 DeaktIstAktiv = True
-                MsgBox("Für diesen Standort können keine neuen Einzelaufträge angelegt werden.")
+                If Wiedereinlesen = False Then MsgBox("Für diesen Standort können keine neuen Einzelaufträge angelegt werden.")
                 DeaktIstAktiv = False
                 IstEinzAUftrag = False
                 BarcodeVorhanden = False
