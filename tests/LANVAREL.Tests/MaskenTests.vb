@@ -182,7 +182,7 @@ Public Class MaskenTests
 
     ' Settings opened by the start when the backup folder is missing: the tabs show what was read;
     ' closing refuses a missing camera or backup folder, then writes INI.txt, the settings files,
-    ' Version.txt and DS9.
+    ' Version.txt and DS9, and the start goes on to the employees.
     <Fact>
     Public Sub EinstellungenSchreiben()
         Sonst("1111111111111110101000000010")
@@ -200,7 +200,7 @@ Public Class MaskenTests
                                      fo.txtName.Text = "WM02"
                                      fo.Close()
                                  End Sub)
-        Start()
+        Assert.Equal("Mueller, Hans", Start().lstauswahl.Items(0))
         Assert.Empty(Schritte)
         Assert.Equal("True|False|WM01|WM ohne Scanner|" & d & "/fehlt", sGesehen)
         Assert.True(bOffen)

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The start of 003: Sub Main with frmUhrzeit and frmStart as the program joins them, and
-''' NeuStarten's three outcomes. INI.txt and Sonst_Einst.txt are written beside LANVAREL.exe (the
+''' NeuStarten without the employee list. INI.txt and Sonst_Einst.txt are written beside LANVAREL.exe (the
 ''' test's folder), the lists into the data folder.
 ''' </summary>
 Public Class StartTests
@@ -68,11 +68,16 @@ Public Class StartTests
     End Function
 
     ' OK in frmUhrzeit: the helper program is copied, the start is logged, and frmStart runs with
-    ' the employee list.
+    ' the employee list (with its template ids); the step order is written, and the run's state
+    ' is reset (with entry 22 on, trap and baits count as taken over).
     <Fact>
     Public Sub MainZeigtNachOKDieMitarbeiter()
         File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "Updates", "Scan_Komm.exe"), "neu")
+        Kontrollerg.FalleUebernommen = False
         Assert.Equal("Mitarbeiter:Mueller, Hans|Schmidt, Anna", MainLaufen("cmdOK"))
+        Assert.Equal("7", MitarbeiterD(1).IdVorlage)
+        Assert.Equal(22, File.ReadAllLines(Path.Combine(sExe, "Einstellungen.txt")).Length)
+        Assert.True(Kontrollerg.FalleUebernommen)
         Assert.Equal("neu", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "DRAVATRO", "Scan_Komm.exe")))
         Assert.Contains("Programm wurde gestartet", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "Datum.txt")))
     End Sub
@@ -90,26 +95,6 @@ Public Class StartTests
         Return CStr(args(0))
     End Function
 
-    ' Lists and paths there: INI.txt and the settings are read, the run's state is reset (with
-    ' entry 22 on, trap and baits count as taken over) and the employees are listed.
-    <Fact>
-    Public Sub NeuStartenMitListen()
-        Kontrollerg.sBarcode = "912345"
-        Kontrollerg.FalleUebernommen = False
-        Dim f As New frmStart
-        Assert.Equal("", NeuStarten(f))
-        Assert.Equal("WM ohne Scanner", WelchesGeraet)
-        Assert.Equal(d & "/DRAVATRO_ERG/DS", sDSPfad)
-        Assert.True(STEinstellungen(22).chStatus)
-        Assert.Equal(Chr(186), Kontrollerg.sBarcode)
-        Assert.True(Kontrollerg.FalleUebernommen)
-        Assert.Equal("Mitarbeiter", f.lstauswahl.Tag)
-        Assert.Equal(2, f.lstauswahl.Items.Count)
-        Assert.Equal("7", MitarbeiterD(1).IdVorlage)
-        Assert.Equal(22, File.ReadAllLines(Path.Combine(sExe, "Einstellungen.txt")).Length)
-        f.Dispose()
-    End Sub
-
     ' Without the employee list the start reports "Listen" and lists nothing.
     <Fact>
     Public Sub NeuStartenOhneListen()
@@ -117,17 +102,6 @@ Public Class StartTests
         Dim f As New frmStart
         Assert.Contains("Listen", NeuStarten(f))
         Assert.Equal(0, f.lstauswahl.Items.Count)
-        f.Dispose()
-    End Sub
-
-    ' A backup path from INI.txt that doesn't exist reports "Einstellungen"; the employees still
-    ' show, since the start goes on after the settings dialog.
-    <Fact>
-    Public Sub NeuStartenMitFalschemPfad()
-        Ini(d & "/fehlt")
-        Dim f As New frmStart
-        Assert.Contains("Einstellungen", NeuStarten(f))
-        Assert.Equal(2, f.lstauswahl.Items.Count)
         f.Dispose()
     End Sub
 
