@@ -671,7 +671,7 @@ fehler:
                             ' height of 640: 33 + 3 * 26 = 111 for the fourth step. The Closing
                             ' handler reads the order back from these same Top values.
                             ctl.Top = istart + iIndex * iAbstand
-                            ctl.Checked = mdVariable.Kontrolleintraege(iIndex).KontrAktiviert
+                            ctl.CheckState = If(mdVariable.Kontrolleintraege(iIndex).KontrAktiviert, CheckState.Checked, CheckState.Unchecked)
                             Exit For
                         End If
                     End If
@@ -715,7 +715,7 @@ fehler:
                                    mdVariable.STEinstellungen(iIndex).iTabPageIndex)
                     If IsNothing(ctlT) = False Then
                         ctl = CType(ctlT, CheckBox)
-                        ctl.Checked = mdVariable.STEinstellungen(iIndex).chStatus
+                        ctl.CheckState = If(mdVariable.STEinstellungen(iIndex).chStatus, CheckState.Checked, CheckState.Unchecked)
                     End If
                 End If
                 ' chUVKW is hidden and is reset to unchecked on every pass.
