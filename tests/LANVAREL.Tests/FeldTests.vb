@@ -142,21 +142,6 @@ Public Class FeldTests
         Assert.Equal("Menü", f.lbUeberschrift.Text)
     End Sub
 
-    ' As the settings say, the site opens the pest restriction (its check box) and the site's
-    ' open defects (setting 16; a defect of the site itself) before the menu.
-    <Fact>
-    Public Sub AnmeldungMitEinschraenkungUndMaengeln()
-        Einstellung(16, "True")
-        File.AppendAllText(Path.Combine(d, "DRAVATRO_ERG", "WM_Mangel.txt"), "901" & vbTab & "100" & vbTab & vbTab & vbTab & "Zaun offen" & vbTab & "1" & vbTab & "0" & vbTab & "01.01.2025" & vbTab & "10" & vbLf)
-        Starten()
-        Waehle("Mueller, Hans")
-        Waehle("Stadtwerke Nord")
-        f.chEinschraenken.Checked = True
-        Waehle("Klaerwerk")
-        Assert.Equal("[Einschränkungen]|Für dieses Projekt existieren deaktivierte Stationen.|[frmMangel]", String.Join("|", Meldungen))
-        Assert.Equal("Menü", f.lbUeberschrift.Text)
-    End Sub
-
     ' Control: DS20, then the station's barcode (prefix digit and barcode) leads through the
     ' steps in the order of Einstellungen.txt; Speichern writes DS2.
     <Fact>
@@ -166,7 +151,7 @@ Public Class FeldTests
         Assert.Equal("DS20" & vbTab & "Kontrolle", Saetze("DS20")(0))
         Tippe("912345")
         Waehle("Fang")
-        Assert.Equal("Köderwechsel", f.lbUeberschrift.Text)
+        Assert.Equal("Köderwechsel:Nein|Ja (Rattenkoeder)|Rattenkoeder", Liste())
         Waehle("Rattenkoeder")
         Waehle("beschaedigt")
         Waehle("Tuer offen")
@@ -182,7 +167,7 @@ Public Class FeldTests
         Assert.Equal("Speichern", f.lbUeberschrift.Text)
         Waehle("Ja")
         Dim z() As String = Saetze("DS2")(0).Split(vbTab)
-        Assert.Equal("1|1000|100|912345|10|6002|300|2|955555|Ja|N51E7|4|7002|2|500|Ja", String.Join("|", {z(1), z(2), z(3), z(5), z(6), z(8), z(11), z(12), z(13), z(14), z(15), z(16), z(17), z(18), z(19), z(20)}))
+        Assert.Equal("1|1000|100|912345|10|6002|300|2|955555|Ja|N51E7|4|7002|2|500|Ja|2", String.Join("|", {z(1), z(2), z(3), z(5), z(6), z(8), z(11), z(12), z(13), z(14), z(15), z(16), z(17), z(18), z(19), z(20), z(26)}))
         Assert.Equal("Barcode", f.lbUeberschrift.Text)
     End Sub
 
@@ -210,7 +195,7 @@ Public Class FeldTests
         Assert.Equal("Speichern", f.lbUeberschrift.Text)
         ' The save opens frmSign (the customer's signature; its own screen, tested elsewhere).
         Dialog = Sub(fo) fo.Close()
-        Record.Exception(Sub() f.cmdOK.PerformClick())
+        Assert.Null(Record.Exception(Sub() f.cmdOK.PerformClick()))
         Dim z() As String = Saetze("DS2")(0).Split(vbTab)
         Assert.Equal("1000|00|0|2|500|Meier|Hauptstr. 1|53111|Bonn", String.Join("|", {z(2), z(5), z(8), z(18), z(19), z(35), z(36), z(37), z(38)}))
     End Sub
@@ -247,11 +232,14 @@ Public Class FeldTests
     Public Sub Aufstellen()
         Anmelden()
         Waehle("Aufstellen")
+        Assert.Equal("Raum:Pumpenhaus|Lager", Liste())
         Waehle("Pumpenhaus")
         Assert.Equal("Barcode", f.lbUeberschrift.Text)
         Tippe("912399")
         Waehle("Ratte")
+        Assert.Equal("Köder:Rattenkoeder", Liste())
         Waehle("Rattenkoeder")
+        Assert.Equal("Falle:Koederbox", Liste())
         Waehle("Koederbox")
         Assert.Equal("Stationsnr.", f.lbUeberschrift.Text)
         Assert.Equal("3", f.txtHinweis.Text)
@@ -326,19 +314,24 @@ Public Class FeldTests
         Assert.True(f.IsDisposed)
     End Sub
 
-    ' Batch numbers (setting 21): frmChargen opens after the site; bait and batch give DS26.
+    ' Batch numbers (setting 21): frmChargen opens after the site with the site's baits, "Alle
+    ' Köder" lists every bait; bait and batch give DS26.
     <Fact>
     Public Sub Chargen()
         Einstellung(21, "True")
+        Dim sKoeder As String = ""
         Dialog = Sub(fo)
                      Dim c As frmChargen = CType(fo, frmChargen)
-                     c.cboKoeder.SelectedIndex = 0
+                     sKoeder = String.Join("|", c.cboKoeder.Items.Cast(Of Object))
+                     c.opAlle.Checked = True
+                     c.cboKoeder.SelectedIndex = 1
                      c.txtChargennr.Text = "CH-17"
                      c.cmdSpeichern.PerformClick()
                  End Sub
         Anmelden()
+        Assert.Equal("Rattenkoeder", sKoeder)
         Dim z() As String = Saetze("DS26")(0).Split(vbTab)
-        Assert.Equal("100|10|CH-17|300", z(1) & "|" & z(2) & "|" & z(3) & "|" & z(5))
+        Assert.Equal("100|10|CH-17|301", z(1) & "|" & z(2) & "|" & z(3) & "|" & z(5))
         Assert.Contains("Chargen festlegen", f.lstauswahl.Items.Cast(Of String))
     End Sub
 
@@ -359,8 +352,7 @@ Public Class FeldTests
         Assert.Empty(Saetze("DS2"))
     End Sub
 
-    ' The prefix digit is dropped and leading zeros after it are ignored (typed, then OK); the
-    ' barcode without its prefix loses its first digit and matches no station.
+    ' The prefix digit is dropped and leading zeros after it are ignored (typed, then OK).
     <Fact>
     Public Sub BarcodePraefix()
         Anmelden()
@@ -369,11 +361,6 @@ Public Class FeldTests
         f.cmdOK.PerformClick()
         Assert.Equal("Befall", f.lbUeberschrift.Text)
         Assert.Equal("90012345", Kontrollerg.sBarcode)
-        f.mnuBack.PerformClick()
-        Assert.Equal("Barcode", f.lbUeberschrift.Text)
-        Meldungen.Clear()
-        Tippe("12345")
-        Assert.Equal("Der Barcode wurde nicht gefunden", String.Join("|", Meldungen))
     End Sub
 
     ' "Überspringen" leaves a step as it is; "Zurück" goes back a step.

@@ -51,7 +51,6 @@ Public Class MaskenTests
               "902|100|1000|5001|Koeder nachlegen|0|0|03.01.2025|10|300|Rattenkoeder|2|Stk")
         Liste("WM_Schaedling.txt", "7001|Ratte|1|1", "7002|Maus|2|2")
         Liste("lst_koeder.txt", "300|Rattenkoeder|7001|2|Stk||Nein", "310|Gel|7002|0,5|kg||Ja", "320|Spray|7002|1|Dose||Ja")
-        Liste("lst_koeder_k.txt", "300|Rattenkoeder", "310|Gel")
         AddHandler Application.Idle, AddressOf Leerlauf
     End Sub
 
@@ -428,24 +427,6 @@ Public Class MaskenTests
                          End Sub)
         StandortWaehlen(f)
         Assert.Equal("Mangel (1 Eintrag):Tuer schliesst nicht", sTitel)
-    End Sub
-
-    ' The site choice with batch numbers on: bait and batch give DS26.
-    <Fact>
-    Public Sub ChargeSchreiben()
-        Sonst("1111111111111110001001000010")
-        Dim f As frmStart = Start()
-        Im(Of frmChargen)(Sub(fo)
-                              fo.opAlle.Checked = True
-                              fo.cboKoeder.SelectedIndex = 1
-                              fo.txtChargennr.Text = "CH-77"
-                              fo.cmdSpeichern.PerformClick()
-                              fo.Close()
-                          End Sub)
-        StandortWaehlen(f)
-        Assert.Empty(Schritte)
-        Dim s() As String = Split(Records("DS26").Single(), vbTab)
-        Assert.Equal({"DS26", "100", "10", "CH-77", "310"}, s.Where(Function(x, i) i <> 4).ToArray())
     End Sub
 
     ' "Sign": the strokes drawn with the button down are saved as
