@@ -32,7 +32,7 @@ Public Class clsEinstellungen
         Dim i As Integer = 0
         Dim sSubPfad As String
 
-        ' CodeBase points to the executable, so all settings files live beside it.
+        ' Location is the executable's path, so all settings files live beside it.
         sSubPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         sSubPfad = sSubPfad & "\Einstellungen.txt"
 

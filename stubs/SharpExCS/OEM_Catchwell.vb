@@ -7,11 +7,8 @@ Namespace Global.SharpExCS
 
     Public NotInheritable Class OEM_Catchwell
 
-        Private Shared bBeamHold As Boolean
-
-        ' Holds the beam on (True) or lets it go (False); kept for the next trigger.
+        ' Holds the beam on (True) or lets it go (False); without a scanner there is no beam.
         Public Shared Sub SetBeamHold(ByVal bHold As Boolean)
-            bBeamHold = bHold
         End Sub
 
         ' Acts as a press of the trigger key; without a scanner nothing is read.
