@@ -866,8 +866,9 @@ Module mdVariable
     End Function
 
     ''' <summary>
-    ''' Both outputs are "" when the task is not found, and the first match wins. IDAufgabe is
-    ''' compared as a number, so "007" matches 7.
+    ''' Both outputs are "" when the task is not found; every row of the task counts, so an
+    ''' approval and a later done row give both "Ja". IDAufgabe is compared as a number, so "007"
+    ''' matches 7.
     ''' </summary>
     Public Sub MangelAenderung(ByVal idAufgabe As Integer, ByRef IstGenehmigt As String, ByRef IstErledigt As String)
         Dim i As Integer
@@ -880,9 +881,8 @@ Module mdVariable
             While i <> UBound(VorhMaengel) + 1
                 If Not IsNothing(VorhMaengel(i).IDAufgabe) Then
                     If CDbl(VorhMaengel(i).IDAufgabe) = idAufgabe Then
-                        IstGenehmigt = VorhMaengel(i).IstGenehmigt
-                        IstErledigt = VorhMaengel(i).IstErledigt
-                        Exit While
+                        If VorhMaengel(i).IstGenehmigt = "Ja" Then IstGenehmigt = "Ja"
+                        If VorhMaengel(i).IstErledigt = "Ja" Then IstErledigt = "Ja"
                     End If
                 End If
                 i = i + 1
@@ -1072,12 +1072,12 @@ Module mdVariable
         'Neuen einzelauftrag anlegen
         If sSBarcode = "00" Then
             ' A new single order is only allowed when EinzAuftragStandortOK is set for the current
-            ' site. Otherwise the user is told and False is returned.
+            ' site. Otherwise the user is told (not while re-reading) and False is returned.
             If EinzAuftragStandortOK = False Then
                 ' DeaktIstAktiv is held True only while the message box is open. The same bracket
                 ' is used around every message in this module.
                 DeaktIstAktiv = True
-                MsgBox("Für diesen Standort können keine neuen Einzelaufträge angelegt werden.")
+                If Wiedereinlesen = False Then MsgBox("Für diesen Standort können keine neuen Einzelaufträge angelegt werden.")
                 DeaktIstAktiv = False
                 IstEinzAUftrag = False
                 BarcodeVorhanden = False

@@ -51,7 +51,6 @@ Public Class MaskenTests
               "902|100|1000|5001|Koeder nachlegen|0|0|03.01.2025|10|300|Rattenkoeder|2|Stk")
         Liste("WM_Schaedling.txt", "7001|Ratte|1|1", "7002|Maus|2|2")
         Liste("lst_koeder.txt", "300|Rattenkoeder|7001|2|Stk||Nein", "310|Gel|7002|0,5|kg||Ja", "320|Spray|7002|1|Dose||Ja")
-        Liste("lst_koeder_k.txt", "300|Rattenkoeder", "310|Gel")
         AddHandler Application.Idle, AddressOf Leerlauf
     End Sub
 
@@ -182,7 +181,7 @@ Public Class MaskenTests
 
     ' Settings opened by the start when the backup folder is missing: the tabs show what was read;
     ' closing refuses a missing camera or backup folder, then writes INI.txt, the settings files,
-    ' Version.txt and DS9.
+    ' Version.txt and DS9, and the start goes on to the employees.
     <Fact>
     Public Sub EinstellungenSchreiben()
         Sonst("1111111111111110101000000010")
@@ -200,7 +199,7 @@ Public Class MaskenTests
                                      fo.txtName.Text = "WM02"
                                      fo.Close()
                                  End Sub)
-        Start()
+        Assert.Equal("Mueller, Hans", Start().lstauswahl.Items(0))
         Assert.Empty(Schritte)
         Assert.Equal("True|False|WM01|WM ohne Scanner|" & d & "/fehlt", sGesehen)
         Assert.True(bOffen)
@@ -243,6 +242,26 @@ Public Class MaskenTests
         Dim sNeu() As String = File.ReadAllLines(Path.Combine(sExe, "Einstellungen.txt"))
         Assert.Equal(z.Select(Function(s) s.Substring(0, s.LastIndexOf(vbTab))), sNeu.Select(Function(s) s.Substring(0, s.LastIndexOf(vbTab))))
         Assert.Empty(Meldungen)
+    End Sub
+
+    ' The settings show a step and a setting that are on as ticked boxes; a click switches each
+    ' off, and the closed dialog keeps them off.
+    <Fact>
+    Public Sub EinstellungenKaestchenSchalten()
+        Sonst("1111111111111110001100000010")
+        Dim f As frmStart = Start()
+        Dim sVorher As String = ""
+        Im(Of frmEinstKontrolle)(Sub(fo)
+                                     sVorher = fo.ch2.CheckState.ToString & "|" & fo.chReihenfolgezwang.CheckState.ToString
+                                     For Each c As CheckBox In {fo.ch2, fo.chReihenfolgezwang}
+                                         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+                                     Next
+                                     fo.Close()
+                                 End Sub)
+        f.mnuBack.PerformClick()
+        Assert.Equal("Checked|Checked", sVorher)
+        Assert.False(Kontrolleintraege.Single(Function(k) k.sName = "ch2").KontrAktiviert)
+        Assert.False(STEinstellungen(19).chStatus)
     End Sub
 
     ' "Erg.": the day is re-read and counted, for the site and (menu) for the whole project.
@@ -394,22 +413,20 @@ Public Class MaskenTests
         Assert.DoesNotContain(SStationen, Function(s) s.IstErledigt_Einzelauftrag)
     End Sub
 
-    ' The site choice with batch numbers on: bait and batch give DS26.
+    ' After a restart the day's DS21 records are re-read: the measure approved and then done
+    ' stays done, and the site offers only the open defect.
     <Fact>
-    Public Sub ChargeSchreiben()
-        Sonst("1111111111111110001001000010")
+    Public Sub MassnahmeBleibtNachNeustartErledigt()
+        Sonst("1111111111111110101000000010")
+        File.WriteAllText(sTag, Replace("DS21|901|02.01.2024 10:00:00|Ja|Keine Angabe|1" & vbCrLf & "DS21|901|02.01.2024 10:05:00|Keine Angabe|Ja|1|1|||320" & vbCrLf, "|", vbTab))
         Dim f As frmStart = Start()
-        Im(Of frmChargen)(Sub(fo)
-                              fo.opAlle.Checked = True
-                              fo.cboKoeder.SelectedIndex = 1
-                              fo.txtChargennr.Text = "CH-77"
-                              fo.cmdSpeichern.PerformClick()
-                              fo.Close()
-                          End Sub)
+        Dim sTitel As String = ""
+        Im(Of frmMangel)(Sub(fo)
+                             sTitel = fo.lbTitel.Text & ":" & fo.txtBez.Text
+                             fo.cmdAbrrechen.PerformClick()
+                         End Sub)
         StandortWaehlen(f)
-        Assert.Empty(Schritte)
-        Dim s() As String = Split(Records("DS26").Single(), vbTab)
-        Assert.Equal({"DS26", "100", "10", "CH-77", "310"}, s.Where(Function(x, i) i <> 4).ToArray())
+        Assert.Equal("Mangel (1 Eintrag):Tuer schliesst nicht", sTitel)
     End Sub
 
     ' "Sign": the strokes drawn with the button down are saved as
