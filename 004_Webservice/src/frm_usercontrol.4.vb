@@ -19,11 +19,10 @@ Partial Friend Class frm_usercontrol
 
 
             Dim command As MySqlCommand = cMYSqlVerb.cmysqlConn.CreateCommand
-            ' Copies each sub-login password into user.pass wherever the two differ, so user holds
-            ' the password last set through user_zuordnung. Rows with no user_zuordnung match are
-            ' left alone.
+            ' Copies the password of the user's own row (Ist_Master) into user.pass wherever the two
+            ' differ. Rows with no such row are left alone.
             sSQL = " UPDATE  user INNER JOIN user_zuordnung ON user.U_ID = user_zuordnung.U_ID_zuordnung  " _
-                & " SET user.pass = user_zuordnung.passwort_zuordnung where user.pass <> user_zuordnung.passwort_zuordnung"
+                & " SET user.pass = user_zuordnung.passwort_zuordnung where user.pass <> user_zuordnung.passwort_zuordnung and user_zuordnung.Ist_Master = true"
             command.CommandText = sSQL
             anzahl = command.ExecuteNonQuery
             cMYSqlVerb.MySQLDBSchliessen()
@@ -63,14 +62,12 @@ Partial Friend Class frm_usercontrol
             sSQL = "SELECT unternehmen,user, U_ID FROM user ORDER BY unternehmen"
             command.CommandText = sSQL
             reader = command.ExecuteReader
-            ' When the query returns no rows, the list is not cleared and keeps its previous
-            ' items.
+            ListView1.Items.Clear()
             If reader.HasRows Then
                 With ListView1
                     ' j is the index of the item just added. This holds only because Items was
                     ' cleared before the loop.
                     j = 0
-                    .Items.Clear()
                     Do While reader.Read
                         .Items.Add(reader.Item("U_ID").ToString())
                         ' A freshly added item holds only its text as sub-item 0. Its count is 1,
@@ -114,10 +111,9 @@ Partial Friend Class frm_usercontrol
 
                 command.CommandText = sSQL
                 reader = command.ExecuteReader
-                ' With no rows, lstZuordnung keeps whatever it held before.
+                lstZuordnung.Items.Clear()
                 If reader.HasRows Then
                     With lstZuordnung
-                        .Items.Clear()
                         Do While reader.Read
                             .Items.Add(reader.Item("anm_zuordnung").ToString())
                         Loop
@@ -127,7 +123,7 @@ Partial Friend Class frm_usercontrol
                     reader.Close()
                 End If
                 cMYSqlVerb.MySQLDBSchliessen()
-                If lstZuordnung.Items.Count > 0 Then lstZuordnung.SelectedIndex = 0
+                If lstZuordnung.Items.Count > 0 Then lstZuordnung.SelectedIndex = 0 Else FelderLEerenZuordnung()
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -630,7 +626,7 @@ Partial Friend Class frm_usercontrol
 
     ''' <summary>
     ''' Checks the registration entries before the INSERT into user: company and login name filled,
-    ''' both passwords filled and equal, and txtLoeschen a number of months that fits del_month (TINYINT).
+    ''' both passwords filled and equal.
     ''' </summary>
     Private Function Check_Formular_Userregistrierung() As Boolean
         Check_Formular_Userregistrierung = False
@@ -642,8 +638,6 @@ Partial Friend Class frm_usercontrol
             MessageBox.Show("Das Feld für die Passworteingabe als auch der Passwortwiederholung muss ausgefüllt sein", "Hinweis - Benutzerregistrierung")
         ElseIf Check_Password(txtPasswort1.Text, txtPasswort2.Text) = False Then
             MessageBox.Show("Die Passworteingaben stimmen nicht überein", "Hinweis - Benutzerregistrierung")
-        ElseIf Not IsNumeric(txtLoeschen.Text) OrElse CDbl(txtLoeschen.Text) <> Int(CDbl(txtLoeschen.Text)) OrElse CDbl(txtLoeschen.Text) < 0 OrElse CDbl(txtLoeschen.Text) > 127 Then
-            MessageBox.Show("In dem Feld 'Berichte löschen nach' dürfen nur Zahlen von 0 bis 127 eingetragen werden.", "Hinweis - Benutzerregistrierung")
         Else
             Check_Formular_Userregistrierung = True
         End If
