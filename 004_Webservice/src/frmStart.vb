@@ -4,7 +4,7 @@ Imports System.IO
 Public Class frmStart
     Private path As String
     Private PathNew As String
-    Private SofortStarten As Boolean = False
+    Private SofortStarten As Boolean = Autostart
     Private DateiwurdeVerarbeitet As Boolean = False
     Private Timerzaehler As Integer = 0
     Private IstGeloescht As Boolean = False
@@ -134,8 +134,6 @@ Public Class frmStart
         If UebergabeParameter = "" Then
             path = IO.Path.GetDirectoryName([System].Reflection.Assembly.GetExecutingAssembly.Location)
             path = path & "\Internet\Internet_Upload.txt"
-            ' Location is a plain local path (CodeBase, a file URI, gave "file:/dir" under Mono); a
-            ' leading "file:\" would still be cut.
             If Strings.Left(path, 6) = "file:\" Then
                 path = Strings.Right(path, Len(path) - 6)
             End If
