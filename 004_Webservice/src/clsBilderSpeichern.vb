@@ -112,7 +112,7 @@ Public Class clsBilderSpeichern
                     Application.DoEvents()
                     If iAnzahl > 0 Then
                         For Each sDatei As String In sDateien
-                            ' The last segment after "\" is the file name.
+                            ' The last segment after the system's separator is the file name.
                             asplitstringOrdner = Split(sDatei, IO.Path.DirectorySeparatorChar)
                             sListenName = asplitstringOrdner(UBound(asplitstringOrdner))
 
@@ -229,7 +229,7 @@ Public Class clsBilderSpeichern
 
         bFehler = False 'Bool-Variable setzen für eventl. Probleme
         Try
-            Dim sDatei() As String = IO.Directory.GetFiles(SErgebnisPfad, "*.*", SearchOption.TopDirectoryOnly) 'liest die Dateien in diesem Pfad
+            Dim sDatei() As String = IO.Directory.GetFiles(SErgebnisPfad, "*.*", SearchOption.TopDirectoryOnly).OrderBy(Function(x) x, StringComparer.OrdinalIgnoreCase).ToArray() 'liest die Dateien in diesem Pfad
             If Not IsNothing(sDatei) Then
                 Dim di As New System.IO.DirectoryInfo(SErgebnisPfad)
                 iAnzahl = di.GetFiles.Length 'Anzahl der Dateien im Ordner
@@ -263,10 +263,9 @@ Public Class clsBilderSpeichern
                             'falls es sich bei der Datei um eine Textdatei handelt
                             sDateitype = "Daten"
                             ' sScannerName is not reset per file. Images and signatures therefore
-                            ' get the name from the most recent text file handled before them, or
-                            ' "" if none came first. GetFiles does not guarantee any order. The
-                            ' ByRef values filled here are overwritten below whenever the file
-                            ' name has enough "__" parts.
+                            ' get the name from the text file before them in name order, or ""
+                            ' if none came first. The ByRef values filled here are overwritten
+                            ' below whenever the file name has enough "__" parts.
                             sScannerName = ScannerNameErmitteln(SErgebnisPfad & sDateiName, sStr_Fall, sMtar_inNr)
                             If sScannerName = "" Then
                                 sScannerName = "unbekannt"
@@ -559,11 +558,8 @@ Public Class clsBilderSpeichern
                     If EintragVorhanden(sScannerName, sDateiName, iSize, styp, sPruefFehler) = False Then
                         sr = New FileStream(sPfad, FileMode.Open, FileAccess.Read)
                         iSize = sr.Length
-                        ' ReDim takes an upper bound, so the array has iSize + 1 elements and ends
-                        ' in one zero byte. For a 100-byte file the blob holds 101 bytes while
-                        ' file_size stores 100. UeberzaehligeZeichenEntfernen strips such trailing
-                        ' zero characters when text files are downloaded again.
-                        ReDim bBinaryData(iSize)
+                        ' ReDim takes an upper bound, so the array holds iSize bytes.
+                        ReDim bBinaryData(iSize - 1)
                         sr.Read(bBinaryData, 0, iSize)
                         sr.Close()
 
@@ -822,7 +818,7 @@ Public Class clsBilderSpeichern
 
                 sr = New FileStream(sPfad, FileMode.Open, FileAccess.Read)
                 iSize = sr.Length
-                ReDim bBinaryData(iSize)
+                ReDim bBinaryData(iSize - 1)
                 sr.Read(bBinaryData, 0, iSize)
                 sr.Close()
 
@@ -1565,17 +1561,7 @@ Public Class clsBilderSpeichern
             bw.Close()
             fs.Close()
 
-            ' Only names ending in "txt" are trimmed. Other files keep the trailing zero byte
-            ' stored with the upload.
-            If Microsoft.VisualBasic.Right(sfile, 3) = "txt" Then
-                If UeberzaehligeZeichenEntfernen(sfile) = True Then
-                    Return True 'Positive Rückmeldung der Funktion
-                Else
-                    Return False
-                End If
-            Else
-                Return True
-            End If
+            Return True 'Positive Rückmeldung der Funktion
 
         Catch ex As Exception
             Return False
@@ -1603,9 +1589,9 @@ Public Class clsBilderSpeichern
             If Len(sdateiname) >= 2 Then
                 iZeichen = 0
 
-                ' Drops trailing Chr(0) characters one at a time, such as the extra byte added on
-                ' upload. If the text consists only of zero characters, it shrinks to empty,
-                ' Asc("") throws, and the function returns False.
+                ' Drops trailing Chr(0) characters one at a time. If the text consists only of
+                ' zero characters, it shrinks to empty, Asc("") throws, and the function returns
+                ' False.
                 While iZeichen = 0
                     sLetztezeichen = Microsoft.VisualBasic.Right(sdateiname, 1)
                     iZeichen = Asc(sLetztezeichen)
