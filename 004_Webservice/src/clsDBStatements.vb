@@ -355,7 +355,6 @@ Public Class clsDbStatements
                     commandDB.Connection = cMYSqlVerb.cmysqlConn
                     commandDB.ExecuteNonQuery()
                     '*** 3. den DS aus der Tabelle "Listen" löschen. 
-                    idVorlage = 26 'für liste aufgenommene.
                     sSQL = "Delete from listen where idVorlage = " & idVorlage
                     commandDB.CommandText = sSQL
                     commandDB.Connection = cMYSqlVerb.cmysqlConn
