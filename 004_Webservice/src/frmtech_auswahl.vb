@@ -27,6 +27,7 @@ Public Class frmtech_auswahl
 
         i = 0
         id_Vorlage = 0
+        Liste = True
         sql = "Select count(vorlagen.idvorlage) from vorlagen;"
         anzDS = cAusfuehren.AnzahlDsErmitteln(sql)
 
