@@ -1,3 +1,3 @@
 -- Lokal.mdb beside order.exe (a SQLite file read through stubs/OleDb): the paths of the main program.
 -- PfadWofuer 'Sicherung': the folder of the database backups; 'Datenbank': the main database file.
-CREATE TABLE tbPfade (PfadWofuer TEXT, PfadUndName TEXT);
+CREATE TABLE tbPfade (PfadWofuer TEXT COLLATE NOCASE, PfadUndName TEXT);

@@ -3,4 +3,4 @@
 -- tbInternetDaten: the portal's check dates (mode DB_Abgleich); tbAdresse: the addresses whose
 -- Anmeldename is a portal login (frm_usercontrol, Bearbeiten > "Fehlende Standortinformationen").
 CREATE TABLE tbInternetDaten (idStandort INTEGER, KontrollDatum DATETIME, idProjekt INTEGER);
-CREATE TABLE tbAdresse (IDAdresse INTEGER PRIMARY KEY, Anmeldename TEXT, IdAdresse_Mutter INTEGER);
+CREATE TABLE tbAdresse (IDAdresse INTEGER PRIMARY KEY, Anmeldename TEXT COLLATE NOCASE, IdAdresse_Mutter INTEGER);
