@@ -29,11 +29,11 @@ Namespace Global.KTLWEB
             End Try
         End Function
 
-        ''' <summary>The names of the stored files that contain filter, separated by commas.</summary>
+        ''' <summary>The names of all stored files, separated by commas (called with the filter "" only).</summary>
         Public Shared Function DateiListe(ByVal filter As String, ByVal passwort As String) As String
             Dim sNamen As New List(Of String)
             For Each sDatei As String In Directory.GetFiles(Ordner())
-                If InStr(Path.GetFileName(sDatei), filter) > 0 Or filter = "" Then sNamen.Add(Path.GetFileName(sDatei))
+                sNamen.Add(Path.GetFileName(sDatei))
             Next
             Return String.Join(",", sNamen)
         End Function

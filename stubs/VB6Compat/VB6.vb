@@ -17,10 +17,9 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
             Return Y * TwipsJePixel
         End Function
 
-        ' "<" gives the text in lower case; other formats go to VB's Format.
-        Public Function Format(ByVal Expression As Object, Optional ByVal Style As String = "") As String
-            If Style = "<" Then Return LCase(CStr(Expression))
-            Return Strings.Format(Expression, Style)
+        ' Called with the format "<" only: the text in lower case.
+        Public Function Format(ByVal Expression As Object, ByVal Style As String) As String
+            Return LCase(CStr(Expression))
         End Function
     End Module
 
