@@ -60,10 +60,15 @@ Friend Module Programmstart
         End Using
     End Function
 
-    Public Function Abfrage(ByVal sSQL As String) As Object
+    ''' <summary>Runs sSQL with werte as its parameters @p0, @p1, ... (Nothing as NULL).</summary>
+    Public Function Abfrage(ByVal sSQL As String, ByVal ParamArray werte() As Object) As Object
         Using c As New MySqlConnection(Verbindung)
             c.Open()
-            Return New MySqlCommand(sSQL, c).ExecuteScalar()
+            Dim cmd As New MySqlCommand(sSQL, c)
+            For i As Integer = 0 To werte.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, If(werte(i), DBNull.Value))
+            Next
+            Return cmd.ExecuteScalar()
         End Using
     End Function
 

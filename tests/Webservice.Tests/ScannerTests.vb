@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Mono.Data.Sqlite
 
 ''' <summary>
-''' Issue 14: the scanner results and lists to and from the database (modes erg_in_db, liste_in_db,
+''' The scanner results and lists to and from the database (modes erg_in_db, liste_in_db,
 ''' erg_aus_db, liste_aus_db), the modes without a form, DB_Abgleich and "Fehlende
 ''' Standortinformationen" on an Access .mdb made from 004_Webservice/db/access.sql, and the forms
 ''' frmAnmeldung and frmtech_auswahl. Modes run as Webservice.exe processes (Sub Main); frmlesen,
@@ -21,7 +21,7 @@ Public Class ScannerTests
             If Directory.Exists(d) Then Directory.Delete(d, True)
             Directory.CreateDirectory(d)
         Next
-        Sql("DELETE FROM scan_bilder WHERE scanner_name = 'ScanTest' OR status = 'n'")
+        Sql("DELETE FROM scan_bilder WHERE scanner_name LIKE 'ScanTest%' OR status = 'n'")
         Sql("DELETE FROM listen WHERE idVorlage BETWEEN 9800 AND 9899 OR id_techniker BETWEEN 9800 AND 9899")
         Sql("DELETE FROM vorlagen WHERE idvorlage BETWEEN 9800 AND 9899")
         Sql("DELETE FROM upload_file WHERE IDStandort BETWEEN 9800 AND 9899")
@@ -138,12 +138,30 @@ Public Class ScannerTests
     End Sub
 
     <Fact>
-    Public Sub ErgAusDbGibtDieGespeicherteDateiZurueck()
-        Ergebnisdatei("scantest2.txt", Ergebnis)
+    Public Sub BilderBekommenDenScannerDerTextdateiDavor()
+        For Each sScanner As String In {"a", "b"}
+            Ergebnisdatei(sScanner & ".txt", Replace(Ergebnis, "ScanTest", "ScanTest" & sScanner))
+            For i As Integer = 1 To 3
+                Ergebnisdatei(sScanner & i & ".jpg", sScanner)
+            Next
+        Next
+        Starten(Verbindung & "ºerg_in_db", "Ja")
+        Assert.Equal(3L, Sql("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'a_.jpg' AND scanner_name = 'ScanTesta'"))
+        Assert.Equal(3L, Sql("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'b_.jpg' AND scanner_name = 'ScanTestb'"))
+    End Sub
+
+    <Fact>
+    Public Sub ErgAusDbGibtDieGespeichertenDateienZurueck()
+        ' The handheld writes its text in the ANSI code page (&HE4 is "ä").
+        Dim bText() As Byte = Text.Encoding.ASCII.GetBytes(Ergebnis & "DS2" & vbTab & "M").Concat({CByte(&HE4), CByte(13), CByte(10)}).ToArray()
+        Dim bBild() As Byte = {&HFF, &HD8, &HFF, &HE0, 0, 16, &H4A, &H46, &HFF, &HD9}
+        File.WriteAllBytes(Path.Combine(sErg, "scantest2.txt"), bText)
+        File.WriteAllBytes(Path.Combine(sErg, "scantest3.jpg"), bBild)
         Starten(Verbindung & "ºerg_in_db", "Ja")
         Lesen(False, 0)
-        Assert.Equal(Ergebnis, File.ReadAllText(Path.Combine(sErg, "scantest2_ScanTest.txt")))
-        Assert.Equal("e", Sql("SELECT status FROM scan_bilder WHERE scanner_name = 'ScanTest'"))
+        Assert.Equal(bText, File.ReadAllBytes(Path.Combine(sErg, "scantest2_ScanTest.txt")))
+        Assert.Equal(bBild, File.ReadAllBytes(Path.Combine(sErg, "scantest3_ScanTest.jpg")))
+        Assert.Equal(2L, Sql("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND status = 'e'"))
     End Sub
 
     <Fact>
@@ -152,29 +170,21 @@ Public Class ScannerTests
         File.WriteAllText(Path.Combine(sListen, "lst_projekt.txt"), "P1" & vbCrLf)
         Starten(Verbindung & "ºliste_in_dbº9801ºscantestº1.2.3", "Ja")
         Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9801"))
-        Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9801 AND list_name = 'lst_projekt.txt' AND id_techniker = 9801 AND version = '1.2.3' AND LEFT(list_inhalt, 4) = 'P1" & vbCrLf & "'"))
+        Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9801 AND list_name = 'lst_projekt.txt' AND id_techniker = 9801 AND version = '1.2.3' AND list_inhalt = @p0", "P1" & vbCrLf))
     End Sub
 
     <Fact>
     Public Sub ListeAusDbSchreibtDieListenUndFasstTeileZusammen()
-        For Each s() As String In {({"lst_projekt.txt", "P"}), ({"lst_raum2.txt", "R2"}), ({"lst_raum.txt", "R0"}), ({"lst_raum1.txt", "R1"})}
-            Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES (@p0, @p1, 0, NOW(), @p2, 9802)", s(0), Text.Encoding.ASCII.GetBytes(s(1) & Chr(0)), s(1).Length)
+        For Each s() As String In {({"lst_projekt.txt", "P"}), ({"lst_raum2.txt", "R2"}), ({"lst_raum.txt", "R0"}), ({"lst_raum1.txt", "R1"}),
+                                   ({"WM_fallegeb1.txt", "F1"}), ({"WM_fallegeb_inakt.txt", "I0"}), ({"WM_fallegeb.txt", "F0"}), ({"WM_fallegeb_inakt1.txt", "I1"})}
+            Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES (@p0, @p1, 0, NOW(), @p2, 9802)", s(0), Text.Encoding.ASCII.GetBytes(s(1)), s(1).Length)
         Next
         Lesen(True, 9802)
         Assert.Equal("P", File.ReadAllText(Path.Combine(sListen, "lst_projekt.txt")))
         Assert.Equal("R0" & Environment.NewLine & "R1" & Environment.NewLine & "R2", File.ReadAllText(Path.Combine(sListen, "lst_raum.txt")))
-        Assert.Equal({"lst_projekt.txt", "lst_raum.txt"}, Directory.GetFiles(sListen).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub ListenteileWerdenNachIhrerNummerGruppiertZusammengefasst()
-        For Each s As String In {"WM_fallegeb2", "WM_fallegeb", "WM_fallegeb1", "WM_fallegeb_inakt1", "WM_fallegeb_inakt"}
-            File.WriteAllText(Path.Combine(sListen, s & ".txt"), s)
-        Next
-        Assert.True(New clsBilderSpeichern().Listenzusammenfassen())
-        Assert.Equal(Join({"WM_fallegeb", "WM_fallegeb1", "WM_fallegeb2"}, Environment.NewLine), File.ReadAllText(Path.Combine(sListen, "WM_fallegeb.txt")))
-        Assert.Equal("WM_fallegeb_inakt" & Environment.NewLine & "WM_fallegeb_inakt1", File.ReadAllText(Path.Combine(sListen, "WM_fallegeb_inakt.txt")))
-        Assert.Equal(2, Directory.GetFiles(sListen).Length)
+        Assert.Equal("F0" & Environment.NewLine & "F1", File.ReadAllText(Path.Combine(sListen, "WM_fallegeb.txt")))
+        Assert.Equal("I0" & Environment.NewLine & "I1", File.ReadAllText(Path.Combine(sListen, "WM_fallegeb_inakt.txt")))
+        Assert.Equal({"WM_fallegeb.txt", "WM_fallegeb_inakt.txt", "lst_projekt.txt", "lst_raum.txt"}, Directory.GetFiles(sListen).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray())
     End Sub
 
     <Fact>
@@ -213,8 +223,10 @@ Public Class ScannerTests
         Assert.Equal(1L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_v' AND Passwort = 'geheim' AND idtechniker IS NULL AND Vorlagenname = 'Vorlage A'"))
         Starten(Verbindung & "ºtechVorlage_Verarbeitenº9821ºscantest_wºº7ºVorlage¦B")
         Assert.Equal(1L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_w' AND Passwort IS NULL AND idtechniker = 7 AND Vorlagenname = 'Vorlage B'"))
+        Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', 7, NOW(), 1, 9821)")
         Starten(Verbindung & "ºTechvorlagenLoeschenºscantest_w")
         Assert.Equal(0L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821"))
+        Assert.Equal(0L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9821"))
     End Sub
 
     Private Sub Checkliste(ByVal idStandort As Integer, ByVal dDatum As Date, ByVal idProjekt As Integer)
@@ -245,7 +257,7 @@ Public Class ScannerTests
 
     <Fact>
     Public Sub FehlendeStandortinformationenAusDemMdb()
-        Mdb("INSERT INTO tbAdresse VALUES (9841, 'scantest_std', 1)", "INSERT INTO tbAdresse VALUES (9842, 'scantest_ohne', NULL)")
+        Mdb("INSERT INTO tbAdresse VALUES (9841, 'ScanTest_Std', 1)", "INSERT INTO tbAdresse VALUES (9842, 'scantest_ohne', NULL)")
         Sql("INSERT INTO user (user) VALUES ('scantest_std'), ('scantest_ohne')")
         Checkliste(9841, Today, 1)
         mdTools.psAccessPfad = sMdb
@@ -282,7 +294,7 @@ Public Class ScannerTests
     Public Sub TechAuswahlLiestDieListenDerGewaehltenVorlage()
         Sql("INSERT INTO vorlagen (idvorlage, Anmeldename, Vorlagenname) VALUES (9861, 'scantest_aus', 'scantest Auswahl')")
         Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_projekt.txt', 'A', 0, NOW(), 1, 9861)")
-        mdTools.Liste = True
+        mdTools.Liste = False
         Dim f As New frmtech_auswahl
         f.Show()
         f.cboTechniker.SelectedIndex = f.cboTechniker.Items.IndexOf("scantest Auswahl")

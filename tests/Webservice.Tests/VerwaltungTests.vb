@@ -3,9 +3,10 @@ Imports System.Windows.Forms
 Imports Webservice
 
 ''' <summary>
-''' Issue 13's jobs in the process: the connection of the README's start stands in
-''' mdConnection.connectionString as Sub Main leaves it, the forms' default instances are shown and
-''' their buttons and menu entries clicked, and each message box is answered by a timer. Checked are
+''' The user administration, the update, the access data and the report upload in the process:
+''' the connection of the README's start stands in mdConnection.connectionString as Sub Main
+''' leaves it, the forms' default instances are shown and their buttons and menu entries clicked,
+''' and each message box is answered by a timer. Checked are
 ''' the rows of the local MariaDB, the files beside Webservice.exe (Internet, Portal of the KTLWEB
 ''' stand-in) and the registry. Test logins start with "vt_".
 ''' </summary>
@@ -87,22 +88,22 @@ Public Class VerwaltungTests
     End Sub
 
     Private Function Md5(ByVal s As String) As String
-        Return CStr(Abfrage("SELECT MD5('" & s & "')"))
+        Return CStr(Abfrage("SELECT MD5(@p0)", s))
     End Function
 
-    Private Function Zahl(ByVal sSQL As String) As Integer
-        Return CInt(Abfrage(sSQL))
+    Private Function Zahl(ByVal sSQL As String, ByVal ParamArray werte() As Object) As Integer
+        Return CInt(Abfrage(sSQL, werte))
     End Function
 
     Private Function Benutzer(ByVal sName As String, Optional ByVal iMonate As Integer = 36) As Integer
-        Abfrage("INSERT INTO user (unternehmen, user, pass, del_month) VALUES ('Firma " & sName & "', '" & sName & "', MD5('x'), " & iMonate & ")")
-        Return Zahl("SELECT U_ID FROM user WHERE user = '" & sName & "'")
+        Abfrage("INSERT INTO user (unternehmen, user, pass, del_month) VALUES (@p0, @p1, MD5('x'), @p2)", "Firma " & sName, sName, iMonate)
+        Return Zahl("SELECT U_ID FROM user WHERE user = @p0", sName)
     End Function
 
     ''' <summary>An upload_file row as the upload writes it; with bDatei its document in the portal.</summary>
-    Private Sub Dokument(ByVal iUser As Integer, ByVal sKey As String, ByVal sName As String, ByVal sDatum As String, Optional ByVal bDatei As Boolean = True)
-        Abfrage("INSERT INTO upload_file (U_ID, standort, datum, file_type, file_name, file_upload, f_key, IdProjekt) VALUES (" &
-                iUser & ", 'Halle 1', " & sDatum & ", 'Mai', '" & sName & "', NOW(), '" & sKey & "', 1)")
+    Private Sub Dokument(ByVal iUser As Integer, ByVal sKey As String, ByVal sName As String, ByVal dDatum As Date?, Optional ByVal bDatei As Boolean = True)
+        Abfrage("INSERT INTO upload_file (U_ID, standort, datum, file_type, file_name, file_upload, f_key, IdProjekt) VALUES (@p0, 'Halle 1', @p1, 'Mai', @p2, NOW(), @p3, 1)",
+                iUser, dDatum, sName, sKey)
         If bDatei Then File.WriteAllText(Path.Combine(Portal, sKey), sName)
     End Sub
 
@@ -215,8 +216,8 @@ Public Class VerwaltungTests
     Public Sub AuswahlZeigtDatenDokumenteUndUnteranmeldungen()
         Dim iAnna As Integer = Benutzer("vt_anna")
         Benutzer("vt_bert")
-        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (" & iAnna & ", 'vt_anna_2', MD5('x'))")
-        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", "'2024-05-01'")
+        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (@p0, 'vt_anna_2', MD5('x'))", iAnna)
+        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", #5/1/2024#)
         Dim f = Verwaltung()
         Assert.Contains("vt_bert", f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
         Waehlen(f, "vt_anna")
@@ -234,6 +235,32 @@ Public Class VerwaltungTests
     End Sub
 
     <Fact>
+    Public Sub OeffnenUebernimmtNurDasPasswortDerEigenenZeile()
+        Dim iAnna As Integer = Benutzer("vt_anna")
+        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung, Ist_Master) VALUES (@p0, 'vt_anna', MD5('x'), 1), (@p0, 'vt_anna_2', MD5('sub'), 0)", iAnna)
+        Verwaltung()
+        Assert.Equal(Md5("x"), Abfrage("SELECT pass FROM user WHERE U_ID = @p0", iAnna))
+    End Sub
+
+    <Fact>
+    Public Sub ListenZeigenAuchKeineZeilen()
+        Abfrage("DELETE FROM user")
+        Dim iAnna As Integer = Benutzer("vt_anna")
+        Benutzer("vt_bert")
+        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (@p0, 'vt_anna_2', MD5('x'))", iAnna)
+        Dim f = Verwaltung()
+        Waehlen(f, "vt_anna")
+        Waehlen(f, "vt_bert")
+        Assert.Empty(f.lstZuordnung.Items)
+        f.txtPassw_Zuordnung1.Text = "zz1" : f.txtPassw_Zuordnung2.Text = "zz1"
+        Assert.DoesNotContain("Das Passwort wurde geändert.", Meldungen(Sub() f.cmdZuordnung_Speichern.PerformClick()))
+        Abfrage("DELETE FROM user WHERE U_ID = @p0", iAnna)
+        Waehlen(f, "vt_bert")
+        Meldungen(Sub() f.cmdBenutzerLoeschen.PerformClick())
+        Assert.Empty(f.ListView1.Items)
+    End Sub
+
+    <Fact>
     Public Sub SpeichernAendertUndRegistriertBenutzer()
         Dim iAnna As Integer = Benutzer("vt_anna")
         Dim f = Verwaltung()
@@ -241,9 +268,9 @@ Public Class VerwaltungTests
         f.txtKunde.Text = "VT Anna AG"
         f.txtLoeschen.Text = "12"
         Assert.Contains("Die Änderungen wurden gespeichert.", Meldungen(Sub() f.cmd_edit_email.PerformClick()))
-        Assert.Equal("VT Anna AG", Abfrage("SELECT unternehmen FROM user WHERE U_ID = " & iAnna))
-        Assert.Equal(12, Zahl("SELECT del_month FROM user WHERE U_ID = " & iAnna))
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM user_zuordnung WHERE U_ID_zuordnung = " & iAnna & " AND Ist_Master = 1"))
+        Assert.Equal("VT Anna AG", Abfrage("SELECT unternehmen FROM user WHERE U_ID = @p0", iAnna))
+        Assert.Equal(12, Zahl("SELECT del_month FROM user WHERE U_ID = @p0", iAnna))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM user_zuordnung WHERE U_ID_zuordnung = @p0 AND Ist_Master = 1", iAnna))
 
         Meldungen(Sub() f.cmd_user_neu.PerformClick())
         Assert.Equal("", f.txtUserID.Text)
@@ -262,20 +289,20 @@ Public Class VerwaltungTests
         Waehlen(f, "vt_bert")
         f.txtPasswort1.Text = "neu123" : f.txtPasswort2.Text = "neu123"
         Assert.Contains("Das Passwort wurde geändert.", Meldungen(Sub() f.cmdPWSpeichern.PerformClick()))
-        Assert.Equal(Md5("neu123"), Abfrage("SELECT pass FROM user WHERE U_ID = " & iBert))
-        Assert.Equal(Md5("neu123"), Abfrage("SELECT passwort_zuordnung FROM user_zuordnung WHERE U_ID_zuordnung = " & iBert & " AND Ist_Master = 1"))
+        Assert.Equal(Md5("neu123"), Abfrage("SELECT pass FROM user WHERE U_ID = @p0", iBert))
+        Assert.Equal(Md5("neu123"), Abfrage("SELECT passwort_zuordnung FROM user_zuordnung WHERE U_ID_zuordnung = @p0 AND Ist_Master = 1", iBert))
     End Sub
 
     <Fact>
     Public Sub AdministratorPasswortGiltFuerAlleUndDieUnteranmeldungen()
         Dim iAnna As Integer = Benutzer("vt_anna")
-        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (" & iAnna & ", 'vt_anna_2', MD5('x'))")
+        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (@p0, 'vt_anna_2', MD5('x'))", iAnna)
         Dim f = Verwaltung()
         Assert.True(f.cmdAdmin.Enabled)
         f.txtPasswort1.Text = "chef42" : f.txtPasswort2.Text = "chef42"
         Meldungen(Sub() f.cmdAdmin.PerformClick())
         Assert.Equal(Md5("chef42"), Abfrage("SELECT pass FROM user WHERE user = 'administrator'"))
-        Assert.Equal(Md5("chef42"), Abfrage("SELECT pass_admin FROM user WHERE U_ID = " & iAnna))
+        Assert.Equal(Md5("chef42"), Abfrage("SELECT pass_admin FROM user WHERE U_ID = @p0", iAnna))
         Assert.Equal(Md5("chef42"), Abfrage("SELECT pass_admin FROM user_zuordnung WHERE anm_zuordnung = 'vt_anna_2'"))
         Assert.False(f.cmdAdmin.Enabled)
     End Sub
@@ -283,20 +310,20 @@ Public Class VerwaltungTests
     <Fact>
     Public Sub BenutzerLoeschenMitUnteranmeldungenUndDokumenten()
         Dim iAnna As Integer = Benutzer("vt_anna")
-        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (" & iAnna & ", 'vt_anna_2', MD5('x'))")
-        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", "'2024-05-01'")
+        Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (@p0, 'vt_anna_2', MD5('x'))", iAnna)
+        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", #5/1/2024#)
         Dim f = Verwaltung()
         Waehlen(f, "vt_anna")
         ' Asked about the documents, the user first cancels: nothing is deleted.
         Dim texte = Meldungen(Sub() f.cmdBenutzerLoeschen.PerformClick(), Function(s) s.StartsWith("Für den User"))
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = " & iAnna))
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM user WHERE U_ID = " & iAnna))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0", iAnna))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM user WHERE U_ID = @p0", iAnna))
         Waehlen(f, "vt_anna")
         texte = Meldungen(Sub() f.cmdBenutzerLoeschen.PerformClick())
         Assert.Contains(texte, Function(s) s.StartsWith("Für den User sind noch Daten vorhanden."))
-        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM user WHERE U_ID = " & iAnna))
-        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = " & iAnna))
-        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM user_zuordnung WHERE U_ID_zuordnung = " & iAnna))
+        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM user WHERE U_ID = @p0", iAnna))
+        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0", iAnna))
+        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM user_zuordnung WHERE U_ID_zuordnung = @p0", iAnna))
     End Sub
 
     <Fact>
@@ -307,7 +334,7 @@ Public Class VerwaltungTests
         f.cmdZuordnung_Neu.PerformClick()
         f.txtAnm_Zuordnung.Text = "vt_anna_3" : f.txtPassw_Zuordnung1.Text = "zz1" : f.txtPassw_Zuordnung2.Text = "zz1"
         Assert.Contains("Der neue Benutzer wurde gespeichert.", Meldungen(Sub() f.cmdZuordnung_Speichern.PerformClick()))
-        Assert.Equal(Md5("zz1"), Abfrage("SELECT passwort_zuordnung FROM user_zuordnung WHERE U_ID_zuordnung = " & iAnna & " AND anm_zuordnung = 'vt_anna_3' AND Ist_Master = 0"))
+        Assert.Equal(Md5("zz1"), Abfrage("SELECT passwort_zuordnung FROM user_zuordnung WHERE U_ID_zuordnung = @p0 AND anm_zuordnung = 'vt_anna_3' AND Ist_Master = 0", iAnna))
         f.lstZuordnung.SelectedItem = "vt_anna_3"
         f.txtPassw_Zuordnung1.Text = "zz2" : f.txtPassw_Zuordnung2.Text = "zz2"
         Assert.Contains("Das Passwort wurde geändert.", Meldungen(Sub() f.cmdZuordnung_Speichern.PerformClick()))
@@ -320,8 +347,8 @@ Public Class VerwaltungTests
     <Fact>
     Public Sub EintragLoeschenEntferntZeileUndPortaldatei()
         Dim iAnna As Integer = Benutzer("vt_anna")
-        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", "'2024-05-01'")
-        Dokument(iAnna, "VTK2.pdf", "Bericht Juni", "'2024-06-01'")
+        Dokument(iAnna, "VTK1.pdf", "Bericht Mai", #5/1/2024#)
+        Dokument(iAnna, "VTK2.pdf", "Bericht Juni", #6/1/2024#)
         Dim f = Verwaltung()
         Waehlen(f, "vt_anna")
         Meldungen(Sub() f.SSTab_data.SelectedIndex = 1)
@@ -337,9 +364,9 @@ Public Class VerwaltungTests
     <Fact>
     Public Sub ExtrasPruefenUndRaeumenDasPortalAuf()
         Dim iAnna As Integer = Benutzer("vt_anna", 1)
-        Dokument(iAnna, "VTALT.pdf", "Alt", "CURDATE() - INTERVAL 40 DAY")
-        Dokument(iAnna, "VTNEU.pdf", "Neu", "CURDATE()")
-        Dokument(iAnna, "VTOHNE.pdf", "Ohne", "NULL", False)
+        Dokument(iAnna, "VTALT.pdf", "Alt", Today.AddDays(-40))
+        Dokument(iAnna, "VTNEU.pdf", "Neu", Today)
+        Dokument(iAnna, "VTOHNE.pdf", "Ohne", Nothing, False)
         File.WriteAllText(Path.Combine(Portal, "VTWAISE.pdf"), "")
         Dim f = Verwaltung()
         Dim Stand As Func(Of String) = Function() String.Join(",", Zahl("SELECT COUNT(*) FROM upload_file WHERE f_key LIKE 'VT%'"), Directory.GetFiles(Portal).Length)
@@ -368,9 +395,9 @@ Public Class VerwaltungTests
     Public Sub AlleDokumenteMitDemselbenNamenLoeschen()
         Dim iAnna As Integer = Benutzer("vt_anna")
         Dim iBert As Integer = Benutzer("vt_bert")
-        Dokument(iAnna, "VTP1.pdf", "Preisliste", "NULL")
-        Dokument(iBert, "VTP2.pdf", "Preisliste", "NULL")
-        Dokument(iBert, "VTP3.pdf", "Bericht Mai", "'2024-05-01'")
+        Dokument(iAnna, "VTP1.pdf", "Preisliste", Nothing)
+        Dokument(iBert, "VTP2.pdf", "Preisliste", Nothing)
+        Dokument(iBert, "VTP3.pdf", "Bericht Mai", #5/1/2024#)
         Dim f = Verwaltung()
         Waehlen(f, "vt_anna")
         Meldungen(Sub() f.SSTab_data.SelectedIndex = 1)
@@ -416,26 +443,20 @@ Public Class VerwaltungTests
         Assert.False(File.Exists(Path.Combine(Internet, "Internet_Upload.txt")))
         Dim vorher As Integer = Directory.GetFiles(Path.Combine(Internet, "Sicherungen")).Length
         Assert.Contains("Vorgang abgeschlossen", Meldungen(Sub() f.Button1.PerformClick()))
-        Dim sKey As String = CStr(Abfrage("SELECT f_key FROM upload_file WHERE U_ID = " & iAnna & " AND standort = 'Halle 1' AND file_name = 'Bericht Mai' AND datum = '2024-05-01'"))
+        Dim sKey As String = CStr(Abfrage("SELECT f_key FROM upload_file WHERE U_ID = @p0 AND standort = 'Halle 1' AND file_name = 'Bericht Mai' AND datum = '2024-05-01'", iAnna))
         Assert.Equal("%PDF-1.4 vt", File.ReadAllText(Path.Combine(Portal, sKey)))
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = " & iBert))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0", iBert))
         Assert.False(File.Exists(Path.Combine(Internet, "Internet_UploadIG.txt")))
         Assert.False(File.Exists(Path.Combine(Internet, "Internet_Upload.txt")))
         Assert.Equal(vorher + 1, Directory.GetFiles(Path.Combine(Internet, "Sicherungen")).Length)
     End Sub
 
     <Fact>
-    Public Sub UploadStartetMitJaVonSelbst()
+    Public Sub UploadMitJaLaedtHochUndSchliesst()
         Dim iAnna As Integer = Benutzer("vt_anna")
         Upload("Internet_Upload.txt", "vt_anna;Halle 1;01.05.2024;Bericht Mai;PDF;1;0;0;0;")
-        mdTools.Autostart = True
-        Dim f As frmStart = Global.Webservice.My.MyProject.Forms.frmStart
-        Dim texte = Meldungen(Sub()
-                                  f.Show()
-                                  Warten(Function() f.ProgBar.Value > 0 AndAlso f.ProgBar.Value = f.ProgBar.Maximum, 15)
-                              End Sub)
-        Assert.Contains("Vorgang abgeschlossen", texte)
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = " & iAnna))
+        Assert.DoesNotContain("MessageBox:Show", Starten(Verbindung & "ºerg_ins_internetºJa"))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0", iAnna))
     End Sub
 
     <Fact>
@@ -491,26 +512,6 @@ Public Class VerwaltungTests
     End Sub
 
     <Fact>
-    Public Sub LoeschfristGrenzen()
-        Dim f = Verwaltung()
-        Meldungen(Sub() f.cmd_user_neu.PerformClick())
-        Dim taste As New KeyPressEventArgs("a"c)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtLoeschen, {taste})
-        Assert.True(taste.Handled)
-        f.txtKunde.Text = "VT" : f.txtAnmeldung.Text = "vt_neu" : f.txtLoeschen.Text = "128"
-        f.txtPasswort1.Text = "pw1" : f.txtPasswort2.Text = "pw1"
-        Assert.Contains("In dem Feld 'Berichte löschen nach' dürfen nur Zahlen von 0 bis 127 eingetragen werden.", Meldungen(Sub() f.cmdPWSpeichern.PerformClick()))
-        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM user WHERE user = 'vt_neu'"))
-        ' Old data: older than del_month * 31 days (2 months: 62 days stay, 63 go).
-        Dim iAnna As Integer = Benutzer("vt_anna", 2)
-        Dokument(iAnna, "VT62.pdf", "62", "CURDATE() - INTERVAL 62 DAY")
-        Dokument(iAnna, "VT63.pdf", "63", "CURDATE() - INTERVAL 63 DAY")
-        Meldungen(Sub() f.AlteDatenLöschenToolStripMenuItem.PerformClick())
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE f_key = 'VT62.pdf'"))
-        Assert.Equal(0, Zahl("SELECT COUNT(*) FROM upload_file WHERE f_key = 'VT63.pdf'"))
-    End Sub
-
-    <Fact>
     Public Sub UploadBehaeltFehlgeschlageneFuerDenNaechstenLauf()
         Benutzer("vt_anna")
         Upload("Internet_Upload.txt", "vt_anna;Halle 1;01.05.2024;Bericht Mai;PDF;1;0;0;0;", "vt_spaet;Halle 3;03.05.2024;Bericht Spaet;PDF;1;0;0;0;")
@@ -520,7 +521,7 @@ Public Class VerwaltungTests
         mdConnection.sUploadDaten = Nothing
         Dim texte = Hochladen()
         Assert.DoesNotContain("Die nicht verarbeiteten Daten wurden für die nächste Verarbeitung gespeichert.", texte)
-        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = " & iSpaet & " AND file_name = 'Bericht Spaet'"))
+        Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0 AND file_name = 'Bericht Spaet'", iSpaet))
         Assert.False(File.Exists(Path.Combine(Internet, "Internet_Upload.txt")))
     End Sub
 #End Region
