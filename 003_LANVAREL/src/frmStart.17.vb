@@ -645,6 +645,8 @@ Partial Public Class frmStart
             cmdAlle.Text = "Alle"
             cmdCamera.Enabled = True
             cmdKontrolle.Enabled = True
+            txtHinweis.Visible = True
+            txtHinweis.Enabled = True
             txtHinweis.Left = lbUeberschrift.Left
             txtHinweis.Width = 180 * AufloesungBreite
             txtHinweis.Top = lbUeberschrift.Height + lbUeberschrift.Top + 3
@@ -786,6 +788,8 @@ Partial Public Class frmStart
 
             cmdAlle.Text = "Weiter"
             cmdAlle.Enabled = True
+            txtHinweis.Visible = True
+            txtHinweis.Enabled = True
 
             If Not SWelcheKette = "Aufstellen" Then
                 cmdCamera.Enabled = True
