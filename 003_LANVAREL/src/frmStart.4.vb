@@ -709,6 +709,7 @@ weiter:
             Me.ReturnTasteSperren = True
             Application.DoEvents()
             Me.ReturnTasteSperren = False
+            ListBoxAktivieren(True)
         End If
         Erase RaumD
         objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
@@ -764,6 +765,7 @@ weiter:
         lstauswahl.Items.Clear()
         lbUeberschrift.Text = "Bereich"
         lstauswahl.Tag = "Bereich"
+        ListBoxAktivieren(True)
         Erase RaumD
         objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
         IAnzahl = 0
