@@ -144,7 +144,7 @@ Partial Public Class frmStart
                 End If
                 lstauswahl.Focus()
             End If
-            frm = Nothing
+            frm.Dispose()
             DeaktIstAktiv = False
         ElseIf lbUeberschrift.Text = "Menü" And outlook = "Chargen festlegen" Then
             DeaktIstAktiv = True
@@ -154,7 +154,7 @@ Partial Public Class frmStart
             frm.ShowDialog()
             DeaktIstAktiv = False
             cmdOK.Enabled = True
-            frm = Nothing
+            frm.Dispose()
         ElseIf lbUeberschrift.Text = "Standort-Bem." Then
             If txtBemerkung.Text = "" Then
                 VorhBemerkung = ""

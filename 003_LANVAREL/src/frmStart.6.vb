@@ -274,7 +274,7 @@ Partial Public Class frmStart
                         frmCharge.IDProjekt = Start_idProjekt
                         frmCharge.ShowDialog()
                         DeaktIstAktiv = False
-                        frmCharge = Nothing
+                        frmCharge.Dispose()
                     End If
                     MenueAuswahl("Grund")
 
