@@ -81,10 +81,12 @@ Partial Public Class frmStart
                 'Senden
                 If cSchreib.DS_Schreiben((sSchreibString), kritisch) = False Then
                     ' If the write fails, the project list is not loaded and Tag stays
-                    ' "Mitarbeiter", so the user remains at the employee step.
+                    ' "Mitarbeiter", so the user remains at the employee step; the key-up of the
+                    ' Enter that closes the message is ignored.
                     DeaktIstAktiv = True
                     MsgBox("Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", MsgBoxStyle.Critical)
                     DeaktIstAktiv = False
+                    KeinKeyUpN = True
                 Else
                     ' The km reading is saved for later processing only after its record has been
                     ' written. A True return from KMDateiSchreiben is what shows the warning here.

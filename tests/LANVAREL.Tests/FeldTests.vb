@@ -86,10 +86,11 @@ Public Class FeldTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Presses the key on the control: KeyDown, then KeyUp unless KeyDown took the key.</summary>
+    ''' <summary>Presses the key on the control: KeyDown, its character, then KeyUp unless KeyDown took the key.</summary>
     Private Shared Sub Taste(ByVal c As Control, ByVal k As Keys)
         Dim e As New KeyEventArgs(k)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(k))})
         If Not e.Handled Then GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
         Application.DoEvents()
     End Sub
@@ -128,6 +129,31 @@ Public Class FeldTests
         Waehle("Mueller, Hans")
         Waehle("Stadtwerke Nord")
         Waehle("Klaerwerk")
+    End Sub
+
+    ''' <summary>Releases the key over the control as Windows Forms delivers it: through the form's
+    ''' key preview (frmStart_KeyUp), then to the control.</summary>
+    Private Shared Sub Loslassen(ByVal c As Control, ByVal k As Keys)
+        Dim m() As Object = {Message.Create(c.Handle, &H101, New IntPtr(k), IntPtr.Zero)}
+        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, m)
+        Application.DoEvents()
+    End Sub
+
+    ' A new day: the first Enter on an employee makes the day's file and asks for a restart. The
+    ' key-up of the Enter that closes that message writes nothing; the next Enter writes DS0 for
+    ' the employee chosen.
+    <Fact>
+    Public Sub AnmeldungAmNeuenTag()
+        File.Delete(sErg)
+        Starten()
+        Waehle("Schmidt, Anna")
+        Assert.Equal("Daten konnten nicht geschrieben werden. Starten Sie die Anwendung neu.", String.Join("|", Meldungen))
+        Loslassen(f.lstauswahl, Keys.Enter)
+        Dim sTag As String = Directory.GetFiles(Path.Combine(d, "DRAVATRO_ERG", "Ergebnisse"), "*.txt").Single
+        Assert.DoesNotContain("DS0", File.ReadAllText(sTag))
+        Assert.Equal("Mitarbeiter", f.lbUeberschrift.Text)
+        Waehle("Schmidt, Anna")
+        Assert.Equal("DS0" & vbTab & "2", String.Join(vbTab, File.ReadAllLines(sTag)(0).Split(vbTab).Take(2)))
     End Sub
 
     ' Login: the employee writes DS0, the site DS1 (project, time, site, device); then the menu.
