@@ -46,6 +46,7 @@ Partial Public Class frmStart
                     End If
                 ElseIf e.KeyCode = Keys.Return Then
                     Call cmdOK_Click(sender, e)
+                    KeinKeyUpN = True
                     HinweisEinstellen = True
                 End If
             ElseIf InStr(lbUeberschrift.Text, "Barcode") > 0 Then

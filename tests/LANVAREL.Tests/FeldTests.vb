@@ -139,6 +139,16 @@ Public Class FeldTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Enter as the message loop delivers it: the character is queued before the key-down
+    ''' runs (so a DoEvents of the step takes it), the key-up comes afterwards over cLos, the
+    ''' control that has the focus by then.</summary>
+    Private Shared Sub Enter(ByVal c As Control, ByVal cLos As Control)
+        c.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})))
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(Keys.Enter)})
+        Application.DoEvents()
+        Loslassen(cLos, Keys.Enter)
+    End Sub
+
     ' A new day: the first Enter on an employee makes the day's file and asks for a restart. The
     ' key-up of the Enter that closes that message writes nothing; the next Enter writes DS0 for
     ' the employee chosen.
@@ -154,6 +164,24 @@ Public Class FeldTests
         Assert.Equal("Mitarbeiter", f.lbUeberschrift.Text)
         Waehle("Schmidt, Anna")
         Assert.Equal("DS0" & vbTab & "2", String.Join(vbTab, File.ReadAllLines(sTag)(0).Split(vbTab).Take(2)))
+    End Sub
+
+    ' Enter on a list that takes its step on the key-down (bait change, measure): the key-up that
+    ' follows leaves the next step alone, be it a list or a text step.
+    <Fact>
+    Public Sub EnterNimmtEinenSchritt()
+        Anmelden()
+        Waehle("Kontrolle")
+        Tippe("912345")
+        Waehle("Fang")
+        f.lstauswahl.SelectedIndex = f.lstauswahl.Items.IndexOf("Rattenkoeder")
+        Enter(f.lstauswahl, f.lstauswahl)
+        Assert.Equal("Fallenzustand", f.lbUeberschrift.Text)
+        Waehle("beschaedigt")
+        Waehle("Tuer offen")
+        Assert.Equal("Maßnahme", f.lbUeberschrift.Text)
+        Enter(f.lstauswahl, f.txtHinweis)
+        Assert.Equal("Barcodetausch", f.lbUeberschrift.Text)
     End Sub
 
     ' Login: the employee writes DS0, the site DS1 (project, time, site, device); then the menu.
