@@ -252,10 +252,12 @@ Private Sub ListeStationenInaktiv(ByVal sDatei As String, ByVal SIdStandort As I
     End If
 
 	If VorhandeneDaten Then
-		' DeaktIstAktiv is True only while the message box is open.
+		' DeaktIstAktiv is True only while the message box is open; the key-up of the Enter that
+		' closes it is ignored.
 		DeaktIstAktiv = True
         MsgBox("Für dieses Projekt existieren deaktivierte Stationen.")
 		DeaktIstAktiv = False
+		KeinKeyUpN = True
 	End If
 
     prog_Einlesen.Value = 0

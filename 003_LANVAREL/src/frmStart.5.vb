@@ -333,7 +333,8 @@ Partial Public Class frmStart
         If KeinKeyUpN = False Then
 
             If e.KeyCode = Keys.Enter Then
-
+                ' The area of a single order is taken as OK takes it.
+                If lstauswahl.Tag = "Bereich" Then Call cmdOK_Click(sender, e) : Exit Sub
                 IndexAendernVerarbeiten()
 
             End If

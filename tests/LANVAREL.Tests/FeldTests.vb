@@ -184,7 +184,8 @@ Public Class FeldTests
         Assert.Equal("Barcodetausch", f.lbUeberschrift.Text)
     End Sub
 
-    ' Login: the employee writes DS0, the site DS1 (project, time, site, device); then the menu.
+    ' Login: the employee writes DS0, the site DS1 (project, time, site, device); then the menu,
+    ' which the key-up of the Enter that closes the site's message leaves alone.
     <Fact>
     Public Sub Anmeldung()
         Anmelden()
@@ -193,6 +194,7 @@ Public Class FeldTests
         Dim ds1() As String = Saetze("DS1")(0).Split(vbTab)
         Assert.Equal("100|10|WM01", ds1(1) & "|" & ds1(3) & "|" & ds1(4))
         Assert.Contains("deaktiviert", String.Join("|", Meldungen))
+        Loslassen(f.lstauswahl, Keys.Enter)
         Assert.Equal("Menü", f.lbUeberschrift.Text)
     End Sub
 
@@ -225,7 +227,7 @@ Public Class FeldTests
         Assert.Equal("Barcode", f.lbUeberschrift.Text)
     End Sub
 
-    ' Single order: "00" on a site that allows it, an area, the address (frmAdresse), then
+    ' Single order: "00" on a site that allows it, an area (Enter), the address (frmAdresse), then
     ' measure and defect with OK; the address takes the strong infestation, which the measure
     ' sets to "0"; DS2 carries the address.
     <Fact>
@@ -239,7 +241,7 @@ Public Class FeldTests
                      a.txtName.Text = "Meier" : a.txtStrasse.Text = "Hauptstr. 1" : a.txtPLZ.Text = "53111" : a.txtOrt.Text = "Bonn"
                      a.cmdOK.PerformClick()
                  End Sub
-        f.cmdOK.PerformClick()
+        Waehle("Erdgeschoss")
         Assert.Equal("Maßnahme:Koeder nachgelegt", Liste())
         Assert.Equal("6004", Kontrollerg.sBEfall)
         f.cmdOK.PerformClick()
