@@ -529,10 +529,10 @@ FehlerbehandlungVonBefehlscmdVorgaenger_Click:
     ''' <summary>
     ''' Closing validates the fields in view, as Windows validates only the active one. Mono's Close
     ''' validates every child, so the hidden, empty time and pause fields would refuse to let the
-    ''' program end.
+    ''' program end. While no field has the focus yet (Load ending the program), none is validated.
     ''' </summary>
     Public Overrides Function ValidateChildren() As Boolean
-        Return ValidateChildren(ValidationConstraints.Visible)
+        Return ActiveControl Is Nothing OrElse ValidateChildren(ValidationConstraints.Visible)
     End Function
     Private Sub Beenden()
         Dim localKey As RegistryKey

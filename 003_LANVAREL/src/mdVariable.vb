@@ -1504,7 +1504,16 @@ Feherler:
 
 
         frmUhrzeit.ShowDialog()
-        If UhrzeitOK Then Application.Run(frmStart)
+        ' Load runs in Show, and the program loop runs only when Load has not ended the program
+        ' (missing lists). Mono raises Load while it maps a new visible window, and a form closed
+        ' there breaks the rest of that creation: with the handle made first, Load runs after it,
+        ' as on Windows.
+        If UhrzeitOK Then
+            Dim f As frmStart = frmStart
+            Dim hFenster As IntPtr = f.Handle
+            f.Show()
+            If Not f.IsDisposed Then Application.Run(f)
+        End If
 
     End Sub
 

@@ -1,9 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The start of 003: Sub Main with frmUhrzeit and frmStart as the program joins them, and
-''' NeuStarten without the employee list. INI.txt and Sonst_Einst.txt are written beside LANVAREL.exe (the
-''' test's folder), the lists into the data folder.
+''' The start of 003: Sub Main with frmUhrzeit and frmStart as the program joins them. INI.txt and
+''' Sonst_Einst.txt are written beside LANVAREL.exe (the test's folder), the lists into the data folder.
 ''' </summary>
 Public Class StartTests
     Implements IDisposable
@@ -11,6 +10,7 @@ Public Class StartTests
     Private ReadOnly d As String
     Private ReadOnly sExe As String = Path.GetDirectoryName(GetType(frmStart).Assembly.Location)
     Private ReadOnly sAltCwd As String = Directory.GetCurrentDirectory()
+    Private ReadOnly Meldungen As New List(Of String)
 
     Public Sub New()
         d = Path.Combine(Path.GetTempPath(), "lvs_" & Guid.NewGuid.ToString("N"))
@@ -43,16 +43,24 @@ Public Class StartTests
         Directory.Delete(d, True)
     End Sub
 
-    ''' <summary>Runs Sub Main; each idle turn clicks the given button of frmUhrzeit, then reads
-    ''' and closes frmStart. Returns frmStart's heading and list, or "" when it never showed.</summary>
+    ''' <summary>Runs Sub Main; each idle turn answers a message box (its text goes to Meldungen), else
+    ''' clicks the given button of frmUhrzeit, else reads and closes frmStart at its first step.
+    ''' Returns frmStart's heading and list, or "" when it never showed. After 30 s it throws.</summary>
     Private Function MainLaufen(ByVal sKnopf As String) As String
         Dim sGesehen As String = ""
         Dim h As EventHandler = Sub(o, e)
-                                    For Each fo As Form In Application.OpenForms
-                                        If TypeOf fo Is frmUhrzeit AndAlso fo.Visible Then
+                                    Dim fs = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList
+                                    Dim m As Form = fs.FirstOrDefault(Function(x) x.GetType.Name = "MessageBoxForm")
+                                    If m IsNot Nothing Then
+                                        Meldungen.Add(CStr(m.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)))
+                                        m.Controls.OfType(Of Button).First.PerformClick()
+                                        Exit Sub
+                                    End If
+                                    For Each fo As Form In fs
+                                        If TypeOf fo Is frmUhrzeit Then
                                             CType(fo.Controls.Find(sKnopf, True)(0), Button).PerformClick()
                                             Exit For
-                                        ElseIf TypeOf fo Is frmStart AndAlso fo.Visible Then
+                                        ElseIf TypeOf fo Is frmStart AndAlso CType(fo, frmStart).lbUeberschrift.Text <> "" Then
                                             Dim f As frmStart = CType(fo, frmStart)
                                             sGesehen = f.lbUeberschrift.Text & ":" & String.Join("|", f.lstauswahl.Items.Cast(Of Object))
                                             fo.Close()
@@ -60,10 +68,20 @@ Public Class StartTests
                                         End If
                                     Next
                                 End Sub
+        Dim t As New Timer With {.Interval = 30000}
+        AddHandler t.Tick, Sub(o, e)
+                               t.Stop()
+                               Throw New TimeoutException("Sub Main endet nicht.")
+                           End Sub
         AddHandler Application.Idle, h
         UhrzeitOK = False
-        mdVariable.Main()
-        RemoveHandler Application.Idle, h
+        t.Start()
+        Try
+            mdVariable.Main()
+        Finally
+            t.Dispose()
+            RemoveHandler Application.Idle, h
+        End Try
         Return sGesehen
     End Function
 
@@ -89,20 +107,14 @@ Public Class StartTests
         Assert.Contains("abgebrochen", File.ReadAllText(Path.Combine(d, "DRAVATRO_ERG", "Datum.txt")))
     End Sub
 
-    Private Shared Function NeuStarten(ByVal f As frmStart) As String
-        Dim args() As Object = {""}
-        GetType(frmStart).GetMethod("NeuStarten", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
-        Return CStr(args(0))
-    End Function
-
-    ' Without the employee list the start reports "Listen" and lists nothing.
+    ' Without the employee list the start says that the lists are missing and ends the program:
+    ' Main returns, with no other message.
     <Fact>
-    Public Sub NeuStartenOhneListen()
+    Public Sub MainEndetOhneListen()
+        File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "Updates", "Scan_Komm.exe"), "neu")
         File.Delete(Path.Combine(d, "DRAVATRO_ERG", "lst_mitarbeiter.txt"))
-        Dim f As New frmStart
-        Assert.Contains("Listen", NeuStarten(f))
-        Assert.Equal(0, f.lstauswahl.Items.Count)
-        f.Dispose()
+        Assert.Equal("", MainLaufen("cmdOK"))
+        Assert.Equal({"Die Anwendung kann nicht gestartet werden. Die Listen aus dem Programm DRAVATRO-Monitor sind noch nicht vorhanden."}, Meldungen)
     End Sub
 
 End Class
