@@ -21,24 +21,13 @@ Public Class ScannerTests
             If Directory.Exists(d) Then Directory.Delete(d, True)
             Directory.CreateDirectory(d)
         Next
-        Sql("DELETE FROM scan_bilder WHERE scanner_name LIKE 'ScanTest%' OR status = 'n'")
-        Sql("DELETE FROM listen WHERE idVorlage BETWEEN 9800 AND 9899 OR id_techniker BETWEEN 9800 AND 9899")
-        Sql("DELETE FROM vorlagen WHERE idvorlage BETWEEN 9800 AND 9899")
-        Sql("DELETE FROM upload_file WHERE IDStandort BETWEEN 9800 AND 9899")
-        Sql("DELETE FROM user WHERE user LIKE 'scantest%'")
+        Abfrage("DELETE FROM scan_bilder WHERE scanner_name LIKE 'ScanTest%' OR status = 'n'")
+        Abfrage("DELETE FROM listen WHERE idVorlage BETWEEN 9800 AND 9899 OR id_techniker BETWEEN 9800 AND 9899")
+        Abfrage("DELETE FROM vorlagen WHERE idvorlage BETWEEN 9800 AND 9899")
+        Abfrage("DELETE FROM upload_file WHERE IDStandort BETWEEN 9800 AND 9899")
+        Abfrage("DELETE FROM user WHERE user LIKE 'scantest%'")
         mdConnection.connectionString = Verbindung
     End Sub
-
-    Private Function Sql(ByVal s As String, ByVal ParamArray werte() As Object) As Object
-        Using c As New MySqlConnection(Verbindung)
-            c.Open()
-            Dim cmd As New MySqlCommand(s, c)
-            For i As Integer = 0 To werte.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, werte(i))
-            Next
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     Private Sub Ergebnisdatei(ByVal sName As String, ByVal sInhalt As String)
         File.WriteAllText(Path.Combine(sErg, sName), sInhalt)
@@ -122,7 +111,7 @@ Public Class ScannerTests
     Public Sub ErgInDbSpeichertUndSichertDieDatei()
         Ergebnisdatei("scantest1.txt", Ergebnis)
         Starten(Verbindung & "ºerg_in_db", "Ja")
-        Assert.Equal(1L, Sql("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND dateiname = 'scantest1.txt' AND status = 'n' AND typ = 'Daten' AND idVorlage = 9801"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND dateiname = 'scantest1.txt' AND status = 'n' AND typ = 'Daten' AND idVorlage = 9801"))
         Assert.False(File.Exists(Path.Combine(sErg, "scantest1.txt")))
         Assert.Equal(Ergebnis, File.ReadAllText(Path.Combine(sErg, "Sicherungen", "scantest1.txt")))
     End Sub
@@ -133,7 +122,7 @@ Public Class ScannerTests
         Starten(Verbindung & "ºerg_in_db", "Ja")
         Ergebnisdatei("scantest1.txt", Ergebnis)
         Starten(Verbindung & "ºerg_in_db", "Ja")
-        Assert.Equal(1L, Sql("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest'"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest'"))
         Assert.False(File.Exists(Path.Combine(sErg, "scantest1.txt")))
     End Sub
 
@@ -146,8 +135,8 @@ Public Class ScannerTests
             Next
         Next
         Starten(Verbindung & "ºerg_in_db", "Ja")
-        Assert.Equal(3L, Sql("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'a_.jpg' AND scanner_name = 'ScanTesta'"))
-        Assert.Equal(3L, Sql("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'b_.jpg' AND scanner_name = 'ScanTestb'"))
+        Assert.Equal(3L, Abfrage("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'a_.jpg' AND scanner_name = 'ScanTesta'"))
+        Assert.Equal(3L, Abfrage("SELECT count(*) FROM scan_bilder WHERE typ = 'Bild' AND dateiname LIKE 'b_.jpg' AND scanner_name = 'ScanTestb'"))
     End Sub
 
     <Fact>
@@ -161,23 +150,23 @@ Public Class ScannerTests
         Lesen(False, 0)
         Assert.Equal(bText, File.ReadAllBytes(Path.Combine(sErg, "scantest2_ScanTest.txt")))
         Assert.Equal(bBild, File.ReadAllBytes(Path.Combine(sErg, "scantest3_ScanTest.jpg")))
-        Assert.Equal(2L, Sql("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND status = 'e'"))
+        Assert.Equal(2L, Abfrage("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND status = 'e'"))
     End Sub
 
     <Fact>
     Public Sub ListeInDbErsetztDieListenDerVorlage()
-        Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_alt.txt', 'x', 9801, NOW(), 1, 9801)")
+        Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_alt.txt', 'x', 9801, NOW(), 1, 9801)")
         File.WriteAllText(Path.Combine(sListen, "lst_projekt.txt"), "P1" & vbCrLf)
         Starten(Verbindung & "ºliste_in_dbº9801ºscantestº1.2.3", "Ja")
-        Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9801"))
-        Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9801 AND list_name = 'lst_projekt.txt' AND id_techniker = 9801 AND version = '1.2.3' AND list_inhalt = @p0", "P1" & vbCrLf))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM listen WHERE idVorlage = 9801"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM listen WHERE idVorlage = 9801 AND list_name = 'lst_projekt.txt' AND id_techniker = 9801 AND version = '1.2.3' AND list_inhalt = @p0", "P1" & vbCrLf))
     End Sub
 
     <Fact>
     Public Sub ListeAusDbSchreibtDieListenUndFasstTeileZusammen()
         For Each s() As String In {({"lst_projekt.txt", "P"}), ({"lst_raum2.txt", "R2"}), ({"lst_raum.txt", "R0"}), ({"lst_raum1.txt", "R1"}),
                                    ({"WM_fallegeb1.txt", "F1"}), ({"WM_fallegeb_inakt.txt", "I0"}), ({"WM_fallegeb.txt", "F0"}), ({"WM_fallegeb_inakt1.txt", "I1"})}
-            Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES (@p0, @p1, 0, NOW(), @p2, 9802)", s(0), Text.Encoding.ASCII.GetBytes(s(1)), s(1).Length)
+            Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES (@p0, @p1, 0, NOW(), @p2, 9802)", s(0), Text.Encoding.ASCII.GetBytes(s(1)), s(1).Length)
         Next
         Lesen(True, 9802)
         Assert.Equal("P", File.ReadAllText(Path.Combine(sListen, "lst_projekt.txt")))
@@ -190,22 +179,22 @@ Public Class ScannerTests
     <Fact>
     Public Sub LoeschenTechLoeschtDieListenDesTechnikers()
         For Each id As Integer In {9811, 9812}
-            Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', @p0, NOW(), 1, @p0)", id)
+            Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', @p0, NOW(), 1, @p0)", id)
         Next
         Starten(Verbindung & "ºloeschenTechº9811")
-        Assert.Equal(0L, Sql("SELECT count(*) FROM listen WHERE id_techniker = 9811"))
-        Assert.Equal(1L, Sql("SELECT count(*) FROM listen WHERE id_techniker = 9812"))
+        Assert.Equal(0L, Abfrage("SELECT count(*) FROM listen WHERE id_techniker = 9811"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM listen WHERE id_techniker = 9812"))
     End Sub
 
     <Fact>
     Public Sub ListenLoeschenUndTechlisteLoeschenLeerenIhreTabelle()
-        Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', 9813, NOW(), 1, 9813)")
-        Sql("REPLACE INTO techniker (idtechniker, nachname) VALUES (9813, 'scantest')")
+        Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', 9813, NOW(), 1, 9813)")
+        Abfrage("REPLACE INTO techniker (idtechniker, nachname) VALUES (9813, 'scantest')")
         Starten(Verbindung & "ºListen_Loeschen")
-        Assert.Equal(0L, Sql("SELECT count(*) FROM listen"))
-        Assert.Equal(1L, Sql("SELECT count(*) FROM techniker WHERE idtechniker = 9813"))
+        Assert.Equal(0L, Abfrage("SELECT count(*) FROM listen"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM techniker WHERE idtechniker = 9813"))
         Starten(Verbindung & "ºtechliste_Loeschen")
-        Assert.Equal(0L, Sql("SELECT count(*) FROM techniker"))
+        Assert.Equal(0L, Abfrage("SELECT count(*) FROM techniker"))
     End Sub
 
     <Fact>
@@ -220,17 +209,17 @@ Public Class ScannerTests
     <Fact>
     Public Sub TechVorlageWirdAngelegtGeaendertUndGeloescht()
         Starten(Verbindung & "ºtechVorlage_Verarbeitenº9821ºscantest_vºgeheimº0ºVorlage¦A")
-        Assert.Equal(1L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_v' AND Passwort = 'geheim' AND idtechniker IS NULL AND Vorlagenname = 'Vorlage A'"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_v' AND Passwort = 'geheim' AND idtechniker IS NULL AND Vorlagenname = 'Vorlage A'"))
         Starten(Verbindung & "ºtechVorlage_Verarbeitenº9821ºscantest_wºº7ºVorlage¦B")
-        Assert.Equal(1L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_w' AND Passwort IS NULL AND idtechniker = 7 AND Vorlagenname = 'Vorlage B'"))
-        Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', 7, NOW(), 1, 9821)")
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821 AND Anmeldename = 'scantest_w' AND Passwort IS NULL AND idtechniker = 7 AND Vorlagenname = 'Vorlage B'"))
+        Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_a.txt', 'x', 7, NOW(), 1, 9821)")
         Starten(Verbindung & "ºTechvorlagenLoeschenºscantest_w")
-        Assert.Equal(0L, Sql("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821"))
-        Assert.Equal(0L, Sql("SELECT count(*) FROM listen WHERE idVorlage = 9821"))
+        Assert.Equal(0L, Abfrage("SELECT count(*) FROM vorlagen WHERE idvorlage = 9821"))
+        Assert.Equal(0L, Abfrage("SELECT count(*) FROM listen WHERE idVorlage = 9821"))
     End Sub
 
     Private Sub Checkliste(ByVal idStandort As Integer, ByVal dDatum As Date, ByVal idProjekt As Integer)
-        Sql("INSERT INTO upload_file (U_ID, standort, datum, file_name, f_key, IDStandort, IdProjekt) VALUES (0, 'scantest', @p0, 'Checkliste.pdf', 'scantest', @p1, @p2)", dDatum, idStandort, idProjekt)
+        Abfrage("INSERT INTO upload_file (U_ID, standort, datum, file_name, f_key, IDStandort, IdProjekt) VALUES (0, 'scantest', @p0, 'Checkliste.pdf', 'scantest', @p1, @p2)", dDatum, idStandort, idProjekt)
     End Sub
 
     <Fact>
@@ -258,22 +247,22 @@ Public Class ScannerTests
     <Fact>
     Public Sub FehlendeStandortinformationenAusDemMdb()
         Mdb("INSERT INTO tbAdresse VALUES (9841, 'ScanTest_Std', 1)", "INSERT INTO tbAdresse VALUES (9842, 'scantest_ohne', NULL)")
-        Sql("INSERT INTO user (user) VALUES ('scantest_std'), ('scantest_ohne')")
+        Abfrage("INSERT INTO user (user) VALUES ('scantest_std'), ('scantest_ohne')")
         Checkliste(9841, Today, 1)
         mdTools.psAccessPfad = sMdb
         Dim f As New frm_usercontrol
         f.Show()
         f.FehlendeToolStripMenuItem.PerformClick()
         f.Close()
-        Dim uid As Object = Sql("SELECT U_ID FROM user WHERE user = 'scantest_std'")
-        Assert.Equal(9841, Sql("SELECT ID_Adresse FROM user WHERE user = 'scantest_std'"))
-        Assert.Equal(uid, Sql("SELECT U_ID_Standort FROM upload_file WHERE IDStandort = 9841"))
-        Assert.IsType(Of DBNull)(Sql("SELECT ID_Adresse FROM user WHERE user = 'scantest_ohne'"))
+        Dim uid As Object = Abfrage("SELECT U_ID FROM user WHERE user = 'scantest_std'")
+        Assert.Equal(9841, Abfrage("SELECT ID_Adresse FROM user WHERE user = 'scantest_std'"))
+        Assert.Equal(uid, Abfrage("SELECT U_ID_Standort FROM upload_file WHERE IDStandort = 9841"))
+        Assert.IsType(Of DBNull)(Abfrage("SELECT ID_Adresse FROM user WHERE user = 'scantest_ohne'"))
     End Sub
 
     <Fact>
     Public Sub AnmeldungSetztDieVorlageNurMitRichtigemPasswort()
-        Sql("INSERT INTO vorlagen (idvorlage, Anmeldename, Passwort, Vorlagenname) VALUES (9851, 'scantest_anm', 'geheim', 'Vorlage S')")
+        Abfrage("INSERT INTO vorlagen (idvorlage, Anmeldename, Passwort, Vorlagenname) VALUES (9851, 'scantest_anm', 'geheim', 'Vorlage S')")
         mdTools.id_Vorlage = 0
         Dim f As New frmAnmeldung
         f.Show()
@@ -292,8 +281,8 @@ Public Class ScannerTests
 
     <Fact>
     Public Sub TechAuswahlLiestDieListenDerGewaehltenVorlage()
-        Sql("INSERT INTO vorlagen (idvorlage, Anmeldename, Vorlagenname) VALUES (9861, 'scantest_aus', 'scantest Auswahl')")
-        Sql("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_projekt.txt', 'A', 0, NOW(), 1, 9861)")
+        Abfrage("INSERT INTO vorlagen (idvorlage, Anmeldename, Vorlagenname) VALUES (9861, 'scantest_aus', 'scantest Auswahl')")
+        Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_projekt.txt', 'A', 0, NOW(), 1, 9861)")
         mdTools.Liste = False
         Dim f As New frmtech_auswahl
         f.Show()
