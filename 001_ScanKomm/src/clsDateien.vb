@@ -103,6 +103,7 @@ Public Class clsDateien
                 nCount += 1
             Loop
             SW.Close()
+            Return True
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -163,7 +164,7 @@ Public Class clsDateien
             Return True
         Catch ex As Exception
             MsgBox(ex.Message)
-            Return True
+            Return False
         End Try
 
     End Function
