@@ -3,14 +3,14 @@ Module mdVariable
     Public Const sbuild As String = "02"
     Public Const sVersion As String = "01"
     Structure QOCINFO
-        Dim dwSize As Long
-        Dim dwFlags As Long
-        Dim dwInSpeed As Long
-        Dim dwOutSpeed As Long
+        Dim dwSize As Integer
+        Dim dwFlags As Integer
+        Dim dwInSpeed As Integer
+        Dim dwOutSpeed As Integer
     End Structure
 
     ''' <summary>
     ''' The A alias names the ANSI export; Declare marshals strings as ANSI by default.
     ''' </summary>
-    Declare Function IsDestinationReachable Lib "Sensapi.dll" Alias "IsDestinationReachableA" (ByVal lpszDestination As String, ByVal lpQOCInfo As QOCINFO) As Long
+    Declare Function IsDestinationReachable Lib "Sensapi.dll" Alias "IsDestinationReachableA" (ByVal lpszDestination As String, ByRef lpQOCInfo As QOCINFO) As Integer
 End Module
