@@ -45,15 +45,18 @@ Public Class clsDB
         Lesen.CommandText = sABfrage
         ' OLE DB matches parameters by position, so the name "?" is not used for binding.
         Lesen.Parameters.AddWithValue("?", Swelcher)
-        LerDR = Lesen.ExecuteReader()
-        If LerDR.HasRows Then
-            ' With several matching rows, the last one read is returned.
-            While LerDR.Read
-                PfadAusLokal = LerDR.Item(0)
-            End While
-        End If
-        LerDR.Close()
-        Verb.Close()
+        Try
+            LerDR = Lesen.ExecuteReader()
+            If LerDR.HasRows Then
+                ' With several matching rows, the last one read is returned.
+                While LerDR.Read
+                    PfadAusLokal = LerDR.Item(0)
+                End While
+            End If
+            LerDR.Close()
+        Finally
+            Verb.Close()
+        End Try
     End Function
 
 
@@ -71,7 +74,7 @@ Public Class clsDB
             i = 0
             Try
                 While i <> UBound(sVerzeichnisse) + 1
-                    If sVerzeichnisse(i).ReihenfAnzDBSicherung = 1 Then
+                    If sVerzeichnisse(i).ReihenfAnzDBSicherung = 1 AndAlso sVerzeichnisse(i).sDatum <> "" Then
                         dDatum = sVerzeichnisse(i).sDatum
                         If dDatum < dGrenze Then
                             Try
