@@ -42,7 +42,7 @@ Public Class clsVerz
                     ' File names must begin "YYYY_MM_DD_". They are rebuilt as "DD.MM.YYYY" for
                     ' IsDate and CDate.
                     Dim pos = Split(SVerzName, "_")
-                    Datum = pos(2) & "." & pos(1) & "." & pos(0)
+                    If UBound(pos) >= 2 Then Datum = pos(2) & "." & pos(1) & "." & pos(0) Else Datum = ""
                     If IsDate(Datum) Then
                         Dim Dat As Date = CDate(Datum)
                         If Dat < DAktuell Then
