@@ -57,6 +57,7 @@ Public Class clsCrypt
             fstrW = New System.IO.StreamWriter(geliefert, False, System.Text.Encoding.Default)
             fstrW.Write(sErgebnis)                                                               ' verschlüsselten Text schreiben
             fstrW.Close()
+            Return True
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -108,7 +109,9 @@ Public Class clsCrypt
                         End If
                         sergebnis = sKlartext
                     End If
+                    Return True
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
             End If
         Catch ex As Exception
