@@ -116,7 +116,7 @@ Fehler:
         DeaktIstAktiv = True
         MsgBox(Err.Description)
         DeaktIstAktiv = False
-        fstrW.Close()
+        If Not fstrW Is Nothing Then fstrW.Close()
     End Sub
 
     ''' <summary>
@@ -241,7 +241,7 @@ Fehler:
         DeaktIstAktiv = True
         MsgBox(Err.Description)
         DeaktIstAktiv = False
-        fstrW.Close()
+        If Not fstrW Is Nothing Then fstrW.Close()
     End Sub
 
     ''' <summary>
@@ -288,7 +288,7 @@ Fehler:
                 dStrJahr = Mid(dDateiEndung, 9, 2)
                 dS = dStrJahr & "." & dStrMonat & "." & dStrTag
 
-                If IsDate(dS) = True Then
+                If Date.TryParse(dS, cultNew, System.Globalization.DateTimeStyles.None, da) = True Then
                     da = Date.Parse(dS, cultNew)
                     ' With pAnzDS = 30, that example file is deleted once Now is later than
                     ' 27.02.2016 00:00.
