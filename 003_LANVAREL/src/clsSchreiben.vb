@@ -266,9 +266,9 @@ daFehler:
         DeaktIstAktiv = False
         Err.Clear()
         On Error Resume Next
-        ' strmW may still be Nothing when the error came earlier; Resume Next lets the handler end
-        ' anyway.
-        strmW.Close()
+        ' strmW may still be Nothing when the error came earlier. An error inside the handler is not
+        ' resumed but passed to the caller, so Close is called only on an open writer.
+        If Not strmW Is Nothing Then strmW.Close()
     End Function
 
     Public Function NeueProtokollDatei(ByVal TestPfad As String) As Boolean
@@ -363,7 +363,7 @@ daFehler:
 
     ''' <summary>
     ''' Rebuilds the in-memory results from the control files and the dated result file.
-    ''' AnzSchonKontrolliert is taken from the upper bound of StVorhandeneDaten.
+    ''' AnzSchonKontrolliert is the number of stations loaded into StVorhandeneDaten.
     ''' </summary>
     Public Function VorhandeneDatenwiedereinlesen(ByVal sIDStandort As String, ByVal sIDProjekt As String, ByRef AnzSchonKontrolliert As Integer) As Boolean
         Dim a As String
@@ -907,7 +907,7 @@ daFehler:
             reader = Nothing
         Next
         If IsNothing(StVorhandeneDaten) = False Then
-            AnzSchonKontrolliert = UBound(StVorhandeneDaten)
+            AnzSchonKontrolliert = CInt(lLetzteStatNummer)
         Else
             AnzSchonKontrolliert = 0
         End If
@@ -1339,7 +1339,7 @@ Lokigehzurueck1:
                             End If
                         End If
                     End If
-                    lAltStationsNummer = StationsnummerAusKontrollierten(.sBarcode)
+                    If .StatNrSucheRelevant = True Then lAltStationsNummer = StationsnummerAusKontrollierten(.sBarcode) Else lAltStationsNummer = 0
                     If lAltStationsNummer <> 0 Then lNEu = lAltStationsNummer
                     If lNEu > lOld Then _
                     lOld = lNEu
@@ -1484,7 +1484,7 @@ Lokigehzurueck1:
         strBinPfad = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         sPfad = strBinPfad & "\INI.txt"
         If System.IO.File.Exists(sPfad) = True Then
-            reader = New System.IO.StreamReader(sPfad)
+            reader = New System.IO.StreamReader(sPfad, System.Text.Encoding.Default)
             Do
                 Zeile = reader.ReadLine()
 
@@ -1539,7 +1539,7 @@ Anmelden:
 
                 writer.WriteLine("SyncPfad=" & "\DRAVATRO_ERG\M3SkyCamera")
                 writer.WriteLine("DS=" & "Storage Card\DS")
-                writer.WriteLine("AnzDS = 30")
+                writer.WriteLine("AnzDS=30")
                 writer.WriteLine("GeraeteArt=M3")
 
                 ' This method reads no SDatenpfad key, so SDatenpfad is assigned here only when a
@@ -1561,8 +1561,8 @@ Fehler:
         DeaktIstAktiv = False
 
         On Error Resume Next
-        writer.Close()
-        reader.Close()
+        If Not writer Is Nothing Then writer.Close()
+        If Not reader Is Nothing Then reader.Close()
     End Function
 
     Public Function KMDatenLesen() As Boolean
@@ -1614,8 +1614,8 @@ Fehler:
         MsgBox(Err.Description)
         DeaktIstAktiv = False
         On Error Resume Next
-        writerKm.Close()
-        reader.Close()
+        If Not writerKm Is Nothing Then writerKm.Close()
+        If Not reader Is Nothing Then reader.Close()
         oCultInf = Nothing
     End Function
 
@@ -1803,7 +1803,8 @@ Fehler:
         DeaktIstAktiv = True
         MsgBox(Err.Description)
         DeaktIstAktiv = False
-        writer.Close()
+        If Not writer Is Nothing Then writer.Close()
+        If Not reader Is Nothing Then reader.Close()
     End Sub
 
     ''' <summary>
@@ -2012,6 +2013,7 @@ Fehler:
                                                 If i <> 19 Then
                                                     If i <> 18 Then
                                                         If i <> 17 Then
+                                                            If i <> 16 Then
                                                             If i <> 15 Then
                                                                 If i <> 14 Then
                                                                     If i <> 13 Then
@@ -2033,6 +2035,7 @@ Fehler:
                                                             STEinstellungen(15).iStatus = 0
                                                             STEinstellungen(15).iTabPageIndex = 5
                                                             STEinstellungen(15).sNameSteuerelement = "opStandort"
+                                                            End If
 
                                                             STEinstellungen(16).chStatus = False
                                                             STEinstellungen(16).iTabPageIndex = 6
@@ -2104,7 +2107,7 @@ Fehler:
         MsgBox(Err.Description)
         DeaktIstAktiv = False
         On Error Resume Next
-        reader.Close()
+        If Not reader Is Nothing Then reader.Close()
 
     End Sub
 
