@@ -131,7 +131,7 @@ Public Class frmErgebnis
         If Not IsNothing(stNeueDaten) Then
             Do While Not i = UBound(stNeueDaten) + 1
                 ' ermitteln ob StandortID von idStandort = StandortID in "Neu"
-                If stNeueDaten(i).sIdStandort = Lok_IDStandort Then
+                If stNeueDaten(i).sIdStandort = Lok_IDStandort Or Not bNurStandort Then
 
                     LOK_AnzNeu = LOK_AnzNeu + 1
                     KoederHinzufuegen(stNeueDaten(i).sKoederBez1, stNeueDaten(i).IdKoeder1, stNeueDaten(i).AnzKoeder1)
