@@ -103,7 +103,7 @@ Public Class frmInfo
                 ' Chr(186) in the second or third bait means there is no bait. Example: "A", "B"
                 ' and Chr(186) give "A/B".
                 txtInfo5.Text = .sKoederBez & IIf(.sKoederBez2 = Chr(186), "", "/" & .sKoederBez2) & IIf(.sKoederbez3 = Chr(186), "", "/" & .sKoederbez3)
-                txtInfo6.Text = "KW: " & Format(.sNaechsterKoederwechsel, "dd.MM.yyyy") & "/FW: " & Format(.sNaechsterFallenwechsel, "dd.M.yyyy")
+                txtInfo6.Text = "KW: " & Format(.sNaechsterKoederwechsel, "dd.MM.yyyy") & "/FW: " & Format(.sNaechsterFallenwechsel, "dd.MM.yyyy")
                 ' LetzterBefall holds up to three fields separated by Chr(186), shown in txtInfo7
                 ' to txtInfo9. Example: "x" & Chr(186) & "y" fills txtInfo7 with "x" and txtInfo8
                 ' with "y".
@@ -120,6 +120,8 @@ Public Class frmInfo
                 End If
                 If UBound(StrWerte) >= 2 Then
                     txtInfo9.Text = StrWerte(2)
+                Else
+                    txtInfo9.Text = ""
                 End If
 
 
@@ -192,11 +194,11 @@ Public Class frmInfo
                 MsgBox("Diese Station ist die letzte dieses " & sText)
             End If
         Else
-            ' Each further hit is added to BereitsGefunden so the search does not show it again.
+            ' Einstellen looks up the further hit and adds it to BereitsGefunden so the search does
+            ' not show it again.
             iStatusBemerkung = SucheintragFinden(BereitsGefunden)
             If iStatusBemerkung <> -1 Then
                 IIndex = iStatusBemerkung
-                BereitsGefunden = BereitsGefunden & IIndex & ","
 
                 Einstellen()
             Else
