@@ -61,8 +61,7 @@ Public Class frmInfo_inakt
                     cmdweiter.Text = "Weitersuchen"
                     cmdSpeichern.Enabled = False
                     ' Every call in search mode takes the hit that SucheintragFinden returns for
-                    ' the list and appends it. A caller that already appended an index still goes
-                    ' through this step.
+                    ' the list and appends it.
                     ierg = SucheintragFinden(BereitsGefunden)
                     If ierg <> -1 Then 'suche hat Datensatz gefunden
                         IIndex = ierg
@@ -102,7 +101,7 @@ Public Class frmInfo_inakt
                     ' Chr(186) marks an unused second or third bait. Bait "A", second Chr(186),
                     ' third "C" gives "A/C".
                     txtInfo5.Text = .sKoederBez & IIf(.sKoederBez2 = Chr(186), "", "/" & .sKoederBez2) & IIf(.sKoederbez3 = Chr(186), "", "/" & .sKoederbez3)
-                    txtInfo6.Text = "KW: " & Format(.sNaechsterKoederwechsel, "dd.MM.yyyy") & "/FW: " & Format(.sNaechsterFallenwechsel, "dd.M.yyyy")
+                    txtInfo6.Text = "KW: " & Format(.sNaechsterKoederwechsel, "dd.MM.yyyy") & "/FW: " & Format(.sNaechsterFallenwechsel, "dd.MM.yyyy")
                     ' Up to three last infestations come separated by Chr(186). Parts beyond the
                     ' third are not shown, and missing ones leave their box empty.
                     BArcode = Split(.LetzterBefall, Chr(186))
@@ -194,12 +193,11 @@ Public Class frmInfo_inakt
                 MsgBox("Diese Station ist die letzte dieses " & sMeldung)
             End If
         Else
-            ' In search mode this asks for the next hit, and the found index is appended to the
-            ' list before display.
+            ' In search mode this asks whether there is a next hit; Einstellen appends the found
+            ' index to the list and displays it.
             IErg = SucheintragFinden(Me.BereitsGefunden)
             If IErg <> -1 Then 'suche hat Datensatz gefunden
                 IIndex = IErg
-                BereitsGefunden = BereitsGefunden & IIndex & ","
                 Einstellen()
             Else
                 MsgBox("Keine weiteren Suchergebnisse")
