@@ -20,7 +20,7 @@ Partial Public Class frmStart
         ' and UVLampenSpeichern runs after the write at 176.
         If Not UVERG.sBarcode = Chr(186) Then
             'Barcode hat sich geändert
-            If Not (Kontrollerg.NeuerBarcode = 0) And Not Kontrollerg.NeuerBarcode = Chr(186) Then
+            If Not (Kontrollerg.NeuerBarcode = "0") And Not Kontrollerg.NeuerBarcode = Chr(186) Then
                 UVERG.sBarcode = Kontrollerg.NeuerBarcode
             End If
         Else
@@ -218,7 +218,7 @@ Partial Public Class frmStart
                 cmdCommOeffnen()
             End If
 
-            If STEinstellungen(22).chStatus Then
+            If STEinstellungen(22).chStatus AndAlso Not bcstr Then
 
                 ' stNeueDaten grows by one entry, and the new last entry is filled; ReDim Preserve
                 ' keeps the existing entries. For example, UBound 4 gives index 5 and six entries,
