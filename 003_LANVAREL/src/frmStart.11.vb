@@ -133,6 +133,8 @@ Partial Public Class frmStart
 					DeaktIstAktiv = False
 				End If
 				
+				AufstellenFang()
+				Exit Sub
 			End If
 			'15.11.2011
 
@@ -205,6 +207,7 @@ Partial Public Class frmStart
             lbUeberschrift.Text = "Scan"
             BarcodeVerarbeiten(gsUebernehmenBArcode, False, "")
         End If
+        sFehlende.Dispose()
         sFehlende = Nothing
     End Sub
 	
