@@ -162,6 +162,9 @@ Partial Public Class frmStart
                         e.Handled = True
                     End If
                 End If
+            Else
+                ' Backspace is carried out in KeyUp, which removes the last character.
+                e.Handled = True
             End If
         ElseIf InStr(lbUeberschrift.Text, "Köder") > 0 Then
             If Asc(e.KeyChar.ToString) <> 8 Then 'Backspace
