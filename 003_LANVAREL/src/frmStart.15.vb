@@ -229,7 +229,7 @@ Partial Public Class frmStart
                                     o = "" : txtHinweis.Focus()
                                     mdVariable.IndexLetzter_Kontrolleintrag = MerkIndexLetzterKontrolleintrag
                                 Else
-                                    mdVariable.DeaktIstAktiv = True : GoTo Fenster
+                                    mdVariable.DeaktIstAktiv = False : GoTo Fenster
                                 End If
 
                                 mdVariable.DeaktIstAktiv = True
@@ -597,7 +597,7 @@ weiterBarcode:
                                         ListeMaengel(Start_idProjekt, Start_IDStandort, SDatenpfad & "\WM_Mangel.txt", GesProjektEinlesen)
                                     Else
                                         ListeStationen(SDatenpfad & "\WM_fallegeb.txt", Start_IDStandort, Start_idProjekt, 0, GesProjektEinlesen)
-                                        ListeStationen(SDatenpfad & "\WM_fallegeb_inakt.txt", Start_IDStandort, Start_idProjekt, 0, GesProjektEinlesen)
+                                        ListeStationenInaktiv(SDatenpfad & "\WM_fallegeb_inakt.txt", Start_IDStandort, Start_idProjekt, 0, GesProjektEinlesen)
                                         ListeMaengel(Start_idProjekt, Start_IDStandort, SDatenpfad & "\WM_Mangel.txt", GesProjektEinlesen)
                                     End If
 
