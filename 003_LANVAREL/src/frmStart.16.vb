@@ -172,9 +172,8 @@ Partial Public Class frmStart
             ElseIf lbUeberschrift.Text = "Befall" Then
                 If e = Keys.Return OrElse e = Keys.LineFeed OrElse e = Keys.F23 Then
                     If txtHinweis.Text <> "" Then
-                        ' The text is taken into Kontrollerg.sBEfall before the range check. Text
-                        ' that is not numeric skips the 9999 limit.
-                        Kontrollerg.sBEfall = txtHinweis.Text
+                        ' The text is taken into Kontrollerg.sBEfall only after the range check
+                        ' passes. Text that is not numeric skips the 9999 limit.
                         If IsNumeric(txtHinweis.Text) AndAlso CDbl(txtHinweis.Text) > 9999 Then
                             DeaktIstAktiv = True
                             MsgBox("Der Eintrag darf die Zahl 9999 nicht übersteigen.")
@@ -183,6 +182,7 @@ Partial Public Class frmStart
                             lstauswahl.Focus()
                             cmdOK.Enabled = True
                         Else
+                            Kontrollerg.sBEfall = txtHinweis.Text
                             mnuWeiter.Enabled = True
                             cmdSpeichern.Enabled = True
                             ' "8888" jumps to Kontrolle(KSCAN_RET_TYPE_CODE_35). txtEingKontrolle
@@ -411,6 +411,8 @@ Partial Public Class frmStart
             If lstauswahl.Items.Count <> 0 Then
                 lstauswahl.SelectedIndex = 0
                 cmdOK.Enabled = True
+            Else
+                cmdOK.Enabled = False
             End If
         End If
 
