@@ -112,6 +112,7 @@ Partial Public Class frmStart
       frmNeuFormular.ShowDialog()
       DeaktIstAktiv = False
       UeberschriftEinstellen(False)
+      frmNeuFormular.Dispose()
       frmNeuFormular = Nothing
     Else
       ZurueckNavigieren()
