@@ -438,7 +438,7 @@ NichtNumer1:
                             lstauswahl.Tag = "Roehrenwechsel"
 
                             strNeueAufteilung = eintragAusIDfinden("STRoehrenwechsel", UVERG.RoehreGew)
-                            If IsNothing(strNeueAufteilung) Then
+                            If strNeueAufteilung = "" Then
 
                                 lstauswahl.SelectedItem = "Nein"
                             Else
