@@ -48,6 +48,7 @@ Partial Public Class frmStart
         ZaehlerKoeder = 0
         iZu_Auch_Abgeschlosse = 0
         ReDim AlleBarcodesStucture(0)
+        If iAlle <> 1 Then AlleBArcodes = Nothing
         ReDim VorhKoeder(0)
         alleanz2 = 0
         FileMod = New System.IO.FileInfo(sDatei)
@@ -305,6 +306,10 @@ Checkerr:
         ' DeaktIstAktiv is True only while the error message is shown.
         MsgBox(Err.Description)
         DeaktIstAktiv = False
+        If Not IsNothing(pstr) Then pstr.Close()
+        prog_Einlesen.Value = 0
+        prog_Einlesen.Visible = False
+        Cursor.Current = Cursors.Default
         CInfo = Nothing
         FileMod = Nothing
     End Sub
