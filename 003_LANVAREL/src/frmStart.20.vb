@@ -41,7 +41,7 @@ Partial Public Class frmStart
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
                             iPosInListe = STKoederEingeschraenkt(0).IDKoeder
-                            cSchreib.KoederEinheitVorgSuchenausDatei(AufstellenErg.IDKoeder, "", iPosInListe)
+                            cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
                     End If
@@ -73,7 +73,7 @@ Partial Public Class frmStart
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
                             iPosInListe = STKoederEingeschraenkt(0).IDKoeder
-                            cSchreib.KoederEinheitVorgSuchenausDatei(AufstellenErg.IDKoeder2, "", iPosInListe)
+                            cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
                     End If
@@ -105,7 +105,7 @@ Partial Public Class frmStart
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
                             iPosInListe = STKoederEingeschraenkt(0).IDKoeder
-                            cSchreib.KoederEinheitVorgSuchenausDatei(AufstellenErg.IDKoeder3, "", iPosInListe)
+                            cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
                     End If
@@ -395,6 +395,7 @@ Partial Public Class frmStart
                         lstauswahl.Focus()
                     End If
                 End If
+                frm.Dispose()
                 frm = Nothing
             Else
                 DeaktIstAktiv = True
@@ -452,6 +453,7 @@ Partial Public Class frmStart
                 MsgBox("Die Station ist die letzte in diesem " & sProjektOderStandort)
                 DeaktIstAktiv = False
             End If
+            frm.Dispose()
             frm = Nothing
         Else
             DeaktIstAktiv = True
@@ -475,11 +477,14 @@ FehlerbehandlungVonBefehlscmdNachfolger_Click:
         frm = New frmInfo
 
         'Information anzeigen
-        If Not IndexLetzter_Kontrolleintrag = 0 Then
+        If IndexLetzter_Kontrolleintrag = 1000000 Then
+            MsgBox("Keine Information verfügbar.")
+            DeaktIstAktiv = False
+        ElseIf Not IndexLetzter_Kontrolleintrag = 0 Then
             frm.IIndex = IndexLetzter_Kontrolleintrag - 1
+            frm.lbUeberschrift.Text = frm.lbUeberschrift.Text & " Vorgänger"
             frm.ShowDialog()
             DeaktIstAktiv = False
-            frm.lbUeberschrift.Text = frm.lbUeberschrift.Text & " Vorgänger"
         Else
             DeaktIstAktiv = True
             If GesProjektEinlesen Then
