@@ -217,12 +217,23 @@ Partial Public Class frmStart
                     us = Nothing
                     Exit Sub
                 End If
+                Dim zeitWert As DateTime
+                If Not DateTime.TryParse(txtZeit.Text, us, Globalization.DateTimeStyles.None, zeitWert) Then
+                    DeaktIstAktiv = True
+                    MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
+                    DeaktIstAktiv = False
+                    txtZeit.Focus()
+                    ListeGEsperrt = False
+                    us = Nothing
+                    Exit Sub
+                End If
                 kmstand = txtKM.Text
                 txtKM.Text = ""
-                ' txtZeit must hold a time that parses under de-DE, or DateTime.Parse throws. kmst
+                ' txtZeit must hold a time that parses under de-DE; otherwise the time is asked for
+                ' again. kmst
                 ' is "Ja" when that time is more than 5 minutes from now in either direction. For
                 ' example, 14:00 at 14:07 gives 7, so "Ja"; 14:00 at 14:05 gives 5, so "Nein".
-                kmtand = Format(DateTime.Parse(txtZeit.Text, us), "dd.MM.yyyy HH:mm:ss")
+                kmtand = Format(zeitWert, "dd.MM.yyyy HH:mm:ss")
                 If Abs(DateDiff(DateInterval.Minute, DateTime.Parse(kmtand, us), Now)) > 5 Then
                     kmst = "Ja"
                 Else
@@ -264,9 +275,19 @@ Partial Public Class frmStart
                     us = Nothing
                     Exit Sub
                 End If
+                Dim zeitWert As DateTime
+                If Not DateTime.TryParse(txtZeit.Text, us, Globalization.DateTimeStyles.None, zeitWert) Then
+                    DeaktIstAktiv = True
+                    MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
+                    DeaktIstAktiv = False
+                    txtZeit.Focus()
+                    ListeGEsperrt = False
+                    us = Nothing
+                    Exit Sub
+                End If
                 kmstand = txtKM.Text
                 txtKM.Text = ""
-                kmtand = Format(DateTime.Parse(txtZeit.Text, us), "dd.MM.yyyy HH:mm:ss")
+                kmtand = Format(zeitWert, "dd.MM.yyyy HH:mm:ss")
                 If Abs(DateDiff(DateInterval.Minute, DateTime.Parse(kmtand, us), Now)) > 5 Then
                     kmst = "Ja"
                 Else
