@@ -292,6 +292,7 @@ Partial Public Class frmStart
                             txtKM.Focus()
                             txtKM.SelectionStart = Len(txtKM.Text)
                             Cultures = Nothing
+                            DeaktIstAktiv = False
                             Exit Function
                         End If
                         DeaktIstAktiv = False
@@ -497,7 +498,11 @@ Partial Public Class frmStart
             Call cLokSchr.KoederSuchenAusDatei(Kontrollerg.idArtikelFMassNahme, sIDArtikel)
             Me.txtHinweis.Text = sIDArtikel
             Me.lstauswahl.Focus()
-            Me.VorgMengeFuerKey = CDbl(sIDArtikel)
+            If IsNumeric(sIDArtikel) Then
+                Me.VorgMengeFuerKey = CDbl(sIDArtikel)
+            Else
+                Me.VorgMengeFuerKey = 0
+            End If
             Me.txtHinweis.Enabled = True
         End If
     End Sub
@@ -609,15 +614,16 @@ Partial Public Class frmStart
             sr.Close()
 
             ' The encrypted source is deleted only after the decrypted text has been written.
-            ' Errors while writing or deleting are ignored.
+            ' Errors while writing or deleting are shown.
             If oClsCrypto.PEntschluesseln(sDateiName, "listen_verbergen", CryptText) Then
                 Try
                     Dim writer As New StreamWriter(sBereich, False, System.Text.Encoding.Default)
                     writer.Write(sDateiName)
                     writer.Close()
                     File.Delete(sDateiZumEntschlüsseln)
+                    DateiEntschluesseln = True
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
             End If
 
