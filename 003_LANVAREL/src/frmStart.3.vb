@@ -272,6 +272,11 @@ Private Sub ListeStationenInaktiv(ByVal sDatei As String, ByVal SIdStandort As I
     Exit Sub
 
 Fehlerbehandlung:
+    If Not IsNothing(streive) Then streive.Close()
+    prog_Einlesen.Value = 0
+    prog_Einlesen.Visible = False
+    Cursor.Current = System.Windows.Forms.Cursors.Default
+
     DeaktIstAktiv = True
     MsgBox(Err.Description)
     DeaktIstAktiv = False
