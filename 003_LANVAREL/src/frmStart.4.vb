@@ -45,6 +45,7 @@ Partial Public Class frmStart
             lstauswahl.Items.Insert(1, STFallen(1).FalleBez)
             IAnzahl = 2
         End If
+        Try
         Do
             sLineFromFile = objReader.ReadLine()
             If IsNothing(sLineFromFile) Then
@@ -85,7 +86,9 @@ Partial Public Class frmStart
             End If
 weiter:
         Loop
-        objReader.Close()
+        Finally
+            objReader.Close()
+        End Try
         ' Setting SelectedIndex on an empty list would throw, so the first entry is selected only
         ' when something was loaded.
         If lstauswahl.Items.Count Then lstauswahl.SelectedIndex = 0
@@ -475,6 +478,7 @@ weiter:
 
         objReader = New System.IO.StreamReader(sDatei, System.Text.Encoding.Default)
 
+        Try
         Do
             sLineFromFile = objReader.ReadLine()
             If IsNothing(sLineFromFile) Then
@@ -585,7 +589,9 @@ weiter:
 weiter:
             BLine = True
         Loop
-        objReader.Close()
+        Finally
+            objReader.Close()
+        End Try
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
         txtEingKontrolle.Text = "Befall"
