@@ -28,6 +28,7 @@ Partial Public Class frmStart
         liMaengel = 0
         ReDim MaengelMassnDE(0)
 
+        Try
         'Solange das Ende des Textes noch nicht erreicht wurde
         Do
             sLine = sFile.ReadLine
@@ -87,7 +88,9 @@ Partial Public Class frmStart
 
         Loop
 
-        sFile.Close()
+        Finally
+            sFile.Close()
+        End Try
 
 
     End Sub
@@ -139,6 +142,7 @@ Partial Public Class frmStart
 
         liStandort = 0
 
+        Try
         'Solange das Ende des Textes noch nicht erreicht wurde
         Do
 
@@ -198,12 +202,14 @@ Partial Public Class frmStart
 
         Loop
 
+        Finally
         'Datei schließen
         sFile.Close()
         fiStandort = Nothing
 
         prog_Einlesen.Visible = False
         prog_Einlesen.Value = 0
+        End Try
 
     End Sub
 
