@@ -25,7 +25,7 @@ Partial Public Class frmStart
         sTextProjektStandort = ""
 
         ' This flag is held True while the selection is processed. It is set back to False at the
-        ' end and on both early returns for a missing km reading.
+        ' end and on the early returns for a missing km reading or time.
         ListeGEsperrt = True
         ' With nothing selected, every branch is skipped and only the closing resets run.
         If lstauswahl.SelectedIndex <> -1 Then
@@ -56,7 +56,19 @@ Partial Public Class frmStart
                     ' from the clock by more than 5 minutes in either direction, the record is
                     ' flagged "Ja". For example, 08:00 entered at 08:07 gives 7, so "Ja". At 08:04
                     ' it gives 4, so "Nein".
-                    sDatum = Format(DateTime.Parse(txtZeit.Text, krit), "dd.MM.yyyy HH:mm:ss")
+                    Dim dtZeit As DateTime
+                    If DateTime.TryParse(txtZeit.Text, krit, System.Globalization.DateTimeStyles.None, dtZeit) = False Then
+                        txtKm.Text = sIstKm
+                        DeaktIstAktiv = True
+                        MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
+                        DeaktIstAktiv = False
+                        txtZeit.Focus()
+                        ListeGEsperrt = False
+                        aktUhr = Nothing
+                        krit = Nothing
+                        Exit Sub
+                    End If
+                    sDatum = Format(dtZeit, "dd.MM.yyyy HH:mm:ss")
                     If Math.Abs(DateDiff(DateInterval.Minute, DateTime.Parse(sDatum, krit), Now)) > 5 Then
                         sDauerHaft = "Ja"
                     Else
@@ -375,6 +387,7 @@ Partial Public Class frmStart
                             ' barcode was picked there.
                             gsUebernehmenBArcode = ""
                             Fehlende.ShowDialog()
+                            Fehlende.Dispose()
                             DeaktIstAktiv = False
                             If gsUebernehmenBArcode <> "" Then
                                 txtHinweis.Focus()
@@ -382,6 +395,7 @@ Partial Public Class frmStart
                                 Call BarcodeVerarbeiten(gsUebernehmenBArcode, False, "")
 
 
+                                ListeGEsperrt = False
                                 aktUhr = Nothing
                                 krit = Nothing
                                 Exit Sub
@@ -508,7 +522,7 @@ Eintragen:
                             If lstauswahl.Items.Count <> 0 Then
                                 lstauswahl.SelectedIndex = 0
                                 sDatumDE = STKoederEingeschraenkt(0).IDKoeder
-                                cSchreib.KoederEinheitVorgSuchenausDatei(AufstellenErg.IDKoeder, "", sDatumDE)
+                                cSchreib.KoederEinheitVorgSuchenausDatei(sDatumDE, "", sSaveAnzkoeder)
                                 txtHinweis.Text = sSaveAnzkoeder
 
                             End If
