@@ -36,7 +36,7 @@ Partial Public Class frmStart
             Return
         End If
 
-        If (IsNothing(Me.IDRaum)) Then
+        If (IsNothing(Me.IDRaum) = False) Then
             Kontrollerg.idRaum = Me.IDRaum
         End If
 
