@@ -126,7 +126,7 @@ Partial Public Class frmStart
 	Dim ListeGEsperrt As Boolean
 	Dim IDRaum As String
 	Dim IdSchaedlingAufst_Kontr As String
-	Declare Function PlaySound Lib "Coredll" Alias "PlaySoundW" (ByVal lpszName As String, ByVal hModule As Long, ByVal dwFlags As Long) As Long
+	Declare Function PlaySound Lib "Coredll" Alias "PlaySoundW" (ByVal lpszName As String, ByVal hModule As Integer, ByVal dwFlags As Integer) As Long
 	'------------------------------------------------------------------------
 	Dim IDGebaeude As String
 	Dim SWelcheKette As String
