@@ -911,6 +911,7 @@ Module mdVariable
 
         Dim rstr As System.IO.StreamReader
         rstr = New System.IO.StreamReader(ofile, System.Text.Encoding.Default)
+        Try
 
 
         Do
@@ -1015,8 +1016,9 @@ Module mdVariable
             End If
 
         Loop
-
-        rstr.Close()
+        Finally
+            rstr.Close()
+        End Try
 
     End Sub
 
