@@ -350,7 +350,7 @@ Public Class clsBilderSpeichern
                                 Application.DoEvents()
                             End If
 
-                            sSicherungsordner = SErgebnisPfad & "\Sicherungen\" & sDateiName
+                            sSicherungsordner = SErgebnisPfad & "\Sicherungen\" & Path.GetFileName(tstrsicherungsdatei)
                             If Ordneranlegen(SErgebnisPfad, "Sicherungen") = True Then
 
                                 Try
@@ -786,9 +786,8 @@ Public Class clsBilderSpeichern
                 MySQLCommand.CommandText = sStringCommand
                 MySQLCommand.ExecuteNonQuery()
 
-
+                Return True
             End If
-            Return True
 
         Catch ex As Exception
             ListenLoeschen = False
@@ -1027,6 +1026,7 @@ Public Class clsBilderSpeichern
                     End If
                 Loop
 
+                cMYSqlVerb.MySQLDBSchliessen()
                 mysqlCommand2 = Nothing
                 Fortschrittext = Fortschrittext & vbCrLf & _
                 "Vorgang beendet" & vbCrLf
@@ -1052,6 +1052,7 @@ Public Class clsBilderSpeichern
             LogTextBox.Text = sFortschriftt
             Application.DoEvents()
             bfehler = True
+            cMYSqlVerb.MySQLDBSchliessen()
         End Try
     End Sub
 
