@@ -13,7 +13,7 @@ Public Class frmStart
     End Sub
 
     Private Sub UploadStarten()
-        If Not sUploadDaten Is Nothing Then
+        If Not sUploadDaten Is Nothing AndAlso Not DateiwurdeVerarbeitet AndAlso Not IstGeloescht Then
             Dim LetzterEintragInDenDaten As Integer = UBound(sUploadDaten) + 1
             ' Leaves room for three steps per entry plus the two increments made here. For
             ' example, 4 entries give a maximum of 14.
@@ -95,7 +95,7 @@ Public Class frmStart
             MsgBox(Err.Description)
             If Not File.Exists(sPFad) Then
                 If File.Exists(spfadNeu) Then
-                    File.Move(sPFad, spfadNeu)
+                    File.Move(spfadNeu, sPFad)
                 End If
                 DateiwurdeVerarbeitet = True
             Else
@@ -196,10 +196,12 @@ Public Class frmStart
         'durch das Anhängen der Datei an die > WRITE APPEND< nur angehängt!!!
         Dim objData As String
         'In der Ziel Datei anfügen
-        Dim objStream As New IO.StreamWriter(sZiel, True, System.Text.Encoding.Default)
+        Dim objStream As IO.StreamWriter = Nothing
         ' In der Quell Datei auslesen
-        Dim objReader As New IO.StreamReader(sQuelle, System.Text.Encoding.Default)
+        Dim objReader As IO.StreamReader = Nothing
         Try
+            objStream = New IO.StreamWriter(sZiel, True, System.Text.Encoding.Default)
+            objReader = New IO.StreamReader(sQuelle, System.Text.Encoding.Default)
             Do
                 'datei auslesen
                 objData = objReader.ReadLine
@@ -296,7 +298,7 @@ Public Class frmStart
                     File.Delete(path)
                     ' Prevents FormClosing from writing the deleted entries back to disk.
                     IstGeloescht = True
-                    lstBErichte.Clear()
+                    lstBErichte.Items.Clear()
                     MsgBox("Die Daten wurden gelöscht.")
                 Catch ex As Exception
                     MsgBox("Die Datei konnte nicht gelöscht werden. " & Err.Description)
