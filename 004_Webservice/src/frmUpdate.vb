@@ -20,6 +20,7 @@ Public Class frmUpdate
         Dim sFehler2 As String
         Dim sFehler3 As String
         Dim sFehler4 As String
+        Dim sFehler5 As String = ""
         Dim bTabelleVorhanden As Boolean
         Dim bAenderungenErfolgreich As Boolean
         Dim bErfolgreich As Boolean
@@ -48,8 +49,6 @@ Public Class frmUpdate
 
         End If
 
-        sFehler1 = ""
-
         bTabelleVorhanden = TabelleTechnikerAnlegen(sFehler2)
         If bTabelleVorhanden = False Then
 
@@ -64,7 +63,7 @@ Public Class frmUpdate
 
         End If
 
-        bTabelleVorhanden = TabelleVorlagenAnlegen(sFehler3)
+        bTabelleVorhanden = TabelleVorlagenAnlegen(sFehler5)
         If bTabelleVorhanden = False Then
 
             bErfolgreich = False
@@ -110,7 +109,7 @@ Public Class frmUpdate
 
             ' The parts are joined with CRLF, so an empty part leaves a blank line in the error
             ' box.
-            txtFehler.Text = sFehler1 & vbCrLf & sFehler2 & vbCrLf & sFehler3 & vbCrLf & sFehler4
+            txtFehler.Text = sFehler1 & vbCrLf & sFehler2 & vbCrLf & sFehler3 & vbCrLf & sFehler5 & vbCrLf & sFehler4
 
 
         End If
@@ -648,7 +647,7 @@ Public Class frmUpdate
 
         End If
 
-        sAbfrage = "ALTER TABLE `scan_bilder` ADD `idVorlagen` INT NULL DEFAULT NULL , ADD INDEX ( `idVorlage` )  "
+        sAbfrage = "ALTER TABLE `scan_bilder` ADD `idVorlagen` INT NULL DEFAULT NULL , ADD INDEX ( `idVorlagen` )  "
 
         sFehlerMeldung = ""
         iAffektedRows = 0
@@ -666,7 +665,7 @@ Public Class frmUpdate
 
 
         'Nochmal
-        sAbfrage = "ALTER TABLE `scan_bilder` ADD `idVorlagen` INT NULL DEFAULT NULL , ADD INDEX ( `idVorlage` )  "
+        sAbfrage = "ALTER TABLE `scan_bilder` ADD `idVorlagen` INT NULL DEFAULT NULL , ADD INDEX ( `idVorlagen` )  "
 
         sFehlerMeldung = ""
         iAffektedRows = 0
@@ -869,7 +868,7 @@ Public Class frmUpdate
             Timer1.Enabled = False
             Starten()
 
-            If autoSchliessen = True Then
+            If autoSchliessen = True And chEnde.Checked = True Then
 
                 Me.Close()
 
