@@ -49,6 +49,7 @@ Partial Friend Class frm_usercontrol
                             Application.DoEvents()
                             System.Windows.Forms.MessageBox.Show(sMeldung)
                             Application.DoEvents()
+                            Exit Sub
                         End If
 
                     If MitZuordnung Then
@@ -117,12 +118,16 @@ Partial Friend Class frm_usercontrol
                                     End If
                                 Else
                                     System.Windows.Forms.MessageBox.Show(sMeldung)
+                                    Exit Sub
                                 End If
                             Else
                                 System.Windows.Forms.MessageBox.Show(sMeldung)
+                                Exit Sub
 
                             End If
 
+                        Else
+                            Exit Sub
                         End If
 
                         'Wenn es der Benutzer Administrator ist, das Administratorpasswort löschen
@@ -323,7 +328,7 @@ Partial Friend Class frm_usercontrol
                         IstGeandert = False
                         PasswortGeaendert = False
                     Else
-                        sSQL = "UPDATE user SET pass=MD5('" & MySqlHelper.EscapeString(txtPasswort1.Text) & "') WHERE user LIKE '" & MySqlHelper.EscapeString(txtAnmeldung.Text) & "'"
+                        sSQL = "UPDATE user SET pass=MD5('" & MySqlHelper.EscapeString(txtPasswort1.Text) & "') WHERE user = '" & MySqlHelper.EscapeString(txtAnmeldung.Text) & "'"
                         If cAusfuehren.SQlExecuteAusfuehren(sSQL, sMessage, intDaten, intAntwort, False) = True Then
                             'Noch das Administratorpasswort speichern.
                             Call SpeichernAdminPasswort()
