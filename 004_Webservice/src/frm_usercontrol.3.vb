@@ -571,6 +571,7 @@ ErrorHandler:
             End If
 
         Catch ex As Exception
+            cMYSqlVerb.MySQLDBSchliessen()
             AlleDateienMitGleichemNamenLoeschen = False
             MsgBox(ex.Message)
         End Try
