@@ -291,6 +291,7 @@ Partial Class frm_usercontrol
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            cMYSqlVerb.MySQLDBSchliessen()
         End Try
     End Function
 
