@@ -40,10 +40,10 @@ Public Class frmlesen
             strTechniker = "id_techniker = " & strTechniker
         End If
 
+        AlleSteuerlementeAktivieren(Me, False)
+
         ' Lets the cleared log and the progress bar repaint before the blocking read begins.
         Application.DoEvents()
-
-        AlleSteuerlementeAktivieren(Me, False)
 
         ' The result only sets the checkbox; the read below runs either way.
         If cMYSqlVerb.mySQLVerbOeffnen(mdConnection.connectionString, False) Then
