@@ -185,6 +185,11 @@ Module mdConnection
             ElseIf sUploadDaten(Iindex).dDatumVon = "00:00:00" Then
                dDatumVon = " is NULL "
                DatumVon = " NULL "
+            ElseIf Not IsDate(sUploadDaten(Iindex).dDatumVon) Then
+               SFehlertext = "Das Datum des Eintrags ist ungültig: " & sUploadDaten(Iindex).dDatumVon
+               sUploadDaten(Iindex).sStatus = SFehlertext
+               cMYSqlVerb.MySQLDBSchliessen()
+               Return ""
             Else
                ' The date goes into the SQL as text with dot separators. MySQL accepts any
                ' punctuation as the date delimiter.
@@ -538,6 +543,7 @@ Module mdConnection
             ' including a missing file or a database error.
             If sUploadDaten(lZaehler).sStatus <> "OK" Then
                If File.Exists(sUploadDaten(lZaehler).SLokalPfad) Then
+                  Sfehler = ""
                   Msgstring = DatenSchreiben(lZaehler, Sfehler)
                   ' On a retry the row inserted in the first pass is found by the SELECT in
                   ' DatenSchreiben. The entry then takes the UPDATE path and keeps its f_key.
@@ -689,6 +695,9 @@ Module mdConnection
          End If
          Return False
       Catch
+         If sr IsNot Nothing Then
+            sr.Close()
+         End If
          MsgBox("Die Daten konnten nicht gelesen werden. " & Err.Description)
       End Try
    End Function
@@ -932,6 +941,9 @@ Module mdConnection
             End If
             MReader.Close()
 
+         Else
+            sFehler = "Die Verbindung zur Datenbank konnte nicht geöffnet werden."
+            DateiInDB = False
          End If
       Catch
          sFehler = "Fehler bei der Ermittlung des Eintrags in der Datenbank. " & Err.Description
@@ -1170,6 +1182,7 @@ Module mdConnection
       i = i * -1
       dAktuellesDatum = DateAdd(DateInterval.Month, i, Date.Now)
       sDatum = Format(dAktuellesDatum, "yyyy-MM-dd")
+      AccessFehler = 0
 
 
       Try
