@@ -66,10 +66,26 @@ Public Class PfadTests
         f.Dispose()
     End Sub
 
-    ' At the start, backups older than AnzDS days are deleted by the date in their name.
+    ' At the start, backups older than AnzDS days are deleted by the date in their name; AnzDS
+    ' comes from the INI.txt that the device's registration wrote (read at the next start).
     <Fact>
     Public Sub AlteSicherungenWerdenGeloescht()
-        pAnzDS = 30
+        Dim sIni As String = Path.Combine(Path.GetDirectoryName(GetType(frmStart).Assembly.Location), "INI.txt")
+        File.Delete(sIni)
+        Dim b As Input_Box = LANVAREL.My.MyProject.Forms.Input_Box
+        Dim h As EventHandler = Sub(o, e)
+                                    If b.Visible Then b.txtMeldung.Text = "WM01" : b.cmdOK.PerformClick()
+                                End Sub
+        AddHandler System.Windows.Forms.Application.Idle, h
+        Try
+            Call New clsSchreiben().IniDatenLesen()
+        Finally
+            RemoveHandler System.Windows.Forms.Application.Idle, h
+        End Try
+        pAnzDS = 0
+        Call New clsSchreiben().IniDatenLesen()
+        File.Delete(sIni)
+        sDSPfad = ".\DRAVATRO_ERG\DS"
         Dim sAlt As String = Path.Combine(sDS, "2001_02_03_04_05_06.txt")
         Dim sNeu As String = Path.Combine(sDS, Format(Now, "yyyy_MM_dd_HH_mm_ss") & ".txt")
         File.WriteAllText(sAlt, "")
