@@ -391,10 +391,20 @@ Public Class FeldTests
         Assert.Contains("Chargen festlegen", f.lstauswahl.Items.Cast(Of String))
     End Sub
 
-    ' A text that starts with a letter searches the station numbers and opens frmInfo; a number
-    ' that no station carries gives the code's message; neither writes a record.
+    ' A text that starts with a letter searches the station numbers and opens frmInfo, where
+    ' "Weitersuchen" shows the next hit; a number that no station carries gives the code's
+    ' message; neither writes a record.
     <Fact>
     Public Sub SucheUndUnbekannterBarcode()
+        ' Stations 912346 and 912347 get the numbers 12 and 13: "S1" finds station 1 exactly,
+        ' then 12 and 13.
+        Dim sListe As String = Path.Combine(d, "DRAVATRO_ERG", "WM_fallegeb.txt")
+        Dim z() As String = File.ReadAllLines(sListe, Text.Encoding.Default)
+        For i As Integer = 0 To z.Length - 1
+            Dim s() As String = z(i).Split(vbTab)
+            If s(4) = "12346" Or s(4) = "12347" Then s(8) = "1" & s(8) : z(i) = String.Join(vbTab, s)
+        Next
+        File.WriteAllLines(sListe, z, Text.Encoding.Default)
         Anmelden()
         Waehle("Kontrolle")
         Meldungen.Clear()
@@ -405,6 +415,16 @@ Public Class FeldTests
         Tippe("999999")
         Assert.Equal("Der Barcode wurde nicht gefunden", String.Join("|", Meldungen))
         Assert.Equal("Barcode", f.lbUeberschrift.Text)
+        Dim sGezeigt As New List(Of String)
+        Dialog = Sub(fo)
+                     Dim i As frmInfo = CType(fo, frmInfo)
+                     sGezeigt.Add(i.lbUeberschrift.Text)
+                     i.cmdweiter.PerformClick()
+                     sGezeigt.Add(i.lbUeberschrift.Text)
+                     i.Close()
+                 End Sub
+        Tippe("S1")
+        Assert.Equal({"Akt. Station: 1 / 12345", "Akt. Station: 12 / 12346"}, sGezeigt)
         Assert.Empty(Saetze("DS2"))
     End Sub
 
