@@ -515,11 +515,20 @@ Public Class VerwaltungTests
     Public Sub UploadBehaeltFehlgeschlageneFuerDenNaechstenLauf()
         Benutzer("vt_anna")
         Upload("Internet_Upload.txt", "vt_anna;Halle 1;01.05.2024;Bericht Mai;PDF;1;0;0;0;", "vt_spaet;Halle 3;03.05.2024;Bericht Spaet;PDF;1;0;0;0;")
-        Assert.Contains("Die nicht verarbeiteten Daten wurden für die nächste Verarbeitung gespeichert.", Hochladen())
+        ' A second click in the same session keeps the failed entry once.
+        Dim f As frmStart = Global.Webservice.My.MyProject.Forms.frmStart
+        Dim texte = Meldungen(Sub()
+                                  f.Show()
+                                  f.Button1.PerformClick()
+                                  f.Button1.PerformClick()
+                                  f.Close()
+                                  f.Dispose()
+                              End Sub)
+        Assert.Contains("Die nicht verarbeiteten Daten wurden für die nächste Verarbeitung gespeichert.", texte)
         Assert.Equal({"vt_spaet;Halle 3;03.05.2024;Bericht Spaet;" & Path.Combine(Internet, "vt_bericht.pdf") & ";1;0;0;0;"}, File.ReadAllLines(Path.Combine(Internet, "Internet_Upload.txt")))
         Dim iSpaet As Integer = Benutzer("vt_spaet")
         mdConnection.sUploadDaten = Nothing
-        Dim texte = Hochladen()
+        texte = Hochladen()
         Assert.DoesNotContain("Die nicht verarbeiteten Daten wurden für die nächste Verarbeitung gespeichert.", texte)
         Assert.Equal(1, Zahl("SELECT COUNT(*) FROM upload_file WHERE U_ID = @p0 AND file_name = 'Bericht Spaet'", iSpaet))
         Assert.False(File.Exists(Path.Combine(Internet, "Internet_Upload.txt")))
