@@ -44,6 +44,9 @@ Public Class AufraeumenTests
         Dim neuImport = Importdatei("Sicherungen", 1)
         Dim altLog = Importdatei("Log_Dateien", 12)
         Dim neuLog = Importdatei("Log_Dateien", 0)
+        ' A name without the date parts stays.
+        Dim fremd As String = Path.Combine(Erg, "Sicherungen", "Protokoll.txt")
+        File.WriteAllText(fremd, "")
 
         Dim f As New order.frmStart
         Dim texte = Meldungen(Sub()
@@ -66,6 +69,7 @@ Public Class AufraeumenTests
         Assert.True(File.Exists(neuImport))
         Assert.False(File.Exists(altLog))
         Assert.True(File.Exists(neuLog))
+        Assert.True(File.Exists(fremd))
     End Sub
 
     <Fact>
