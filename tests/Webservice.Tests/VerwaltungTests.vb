@@ -312,7 +312,14 @@ Public Class VerwaltungTests
         Dim iAnna As Integer = Benutzer("vt_anna")
         Abfrage("INSERT INTO user_zuordnung (U_ID_zuordnung, anm_zuordnung, passwort_zuordnung) VALUES (@p0, 'vt_anna_2', MD5('x'))", iAnna)
         Dokument(iAnna, "VTK1.pdf", "Bericht Mai", #5/1/2024#)
+        ' Asked about the administrator's documents, the user cancels: the administrator password
+        ' stays.
+        Abfrage("UPDATE user SET pass_admin = MD5('chef42') WHERE U_ID = @p0", iAnna)
+        Dokument(Benutzer("administrator"), "VTK0.pdf", "Bericht April", #4/1/2024#)
         Dim f = Verwaltung()
+        Waehlen(f, "administrator")
+        Meldungen(Sub() f.cmdBenutzerLoeschen.PerformClick(), Function(s) s.StartsWith("Für den User"))
+        Assert.Equal(Md5("chef42"), Abfrage("SELECT pass_admin FROM user WHERE U_ID = @p0", iAnna))
         Waehlen(f, "vt_anna")
         ' Asked about the documents, the user first cancels: nothing is deleted.
         Dim texte = Meldungen(Sub() f.cmdBenutzerLoeschen.PerformClick(), Function(s) s.StartsWith("Für den User"))
