@@ -110,10 +110,15 @@ Public Class ScannerTests
     <Fact>
     Public Sub ErgInDbSpeichertUndSichertDieDatei()
         Ergebnisdatei("scantest1.txt", Ergebnis)
+        ' A picture and a signature of the same name keep a backup each.
+        Ergebnisdatei("scantest1.jpg", "Bild")
+        Ergebnisdatei("Sign__scantest1.jpg", "Unterschrift")
         Starten(Verbindung & "ºerg_in_db", "Ja")
         Assert.Equal(1L, Abfrage("SELECT count(*) FROM scan_bilder WHERE scanner_name = 'ScanTest' AND dateiname = 'scantest1.txt' AND status = 'n' AND typ = 'Daten' AND idVorlage = 9801"))
         Assert.False(File.Exists(Path.Combine(sErg, "scantest1.txt")))
         Assert.Equal(Ergebnis, File.ReadAllText(Path.Combine(sErg, "Sicherungen", "scantest1.txt")))
+        Assert.Equal("Bild", File.ReadAllText(Path.Combine(sErg, "Sicherungen", "scantest1.jpg")))
+        Assert.Equal("Unterschrift", File.ReadAllText(Path.Combine(sErg, "Sicherungen", "Sign__scantest1.jpg")))
     End Sub
 
     <Fact>
