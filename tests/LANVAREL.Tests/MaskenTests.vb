@@ -216,12 +216,17 @@ Public Class MaskenTests
     End Sub
 
     ' Round trip: all 28 entries of Sonst_Einst.txt (none at its default from 12 on) and both
-    ' blocks of Einstellungen.txt come back unchanged after the dialog is opened and closed.
+    ' blocks of Einstellungen.txt come back unchanged after the dialog is opened and closed. An
+    ' older file of 16 entries keeps its entries 12 to 15.
     <Fact>
     Public Sub EinstellungenHinUndZurueck()
         Dim sWerte As String = "1010101010100012100111111101"
         Sonst(sWerte)
         Dim sSonst As String = File.ReadAllText(Path.Combine(sExe, "Sonst_Einst.txt"))
+        File.WriteAllLines(Path.Combine(sExe, "Sonst_Einst.txt"), sSonst.Split(vbLf).Take(16))
+        Call New clsSchreiben().EinstellungenLesen()
+        Assert.Equal("False|False|True|2", String.Join("|", {CStr(STEinstellungen(12).chStatus), CStr(STEinstellungen(13).chStatus), CStr(STEinstellungen(14).chStatus), CStr(STEinstellungen(15).iStatus)}))
+        File.WriteAllText(Path.Combine(sExe, "Sonst_Einst.txt"), sSonst)
         Dim sK() As String = {"ch11", "ch10", "ch9", "ch8", "ch7", "ch6", "ch5", "ch4", "ch3", "ch2", "ch1"}
         Dim sA() As String = {"ch9", "ch1", "ch6", "ch2", "ch3", "ch4", "ch7", "ch8", "ch10", "ch11", "ch5"}
         Dim sAktivA() As Boolean = {True, True, True, False, True, False, True, False, True, False, False}
