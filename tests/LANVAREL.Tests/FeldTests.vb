@@ -476,6 +476,7 @@ Public Class FeldTests
         Tippe("10000")
         Assert.Equal("Der Eintrag darf die Zahl 9999 nicht übersteigen.", Meldungen(1))
         Assert.Equal("Befall", f.lbUeberschrift.Text)
+        Assert.NotEqual("10000", Kontrollerg.sBEfall)
         Waehle("Fang")
         Do Until f.lbUeberschrift.Text = "Barcodetausch"
             Weiter.PerformClick()
