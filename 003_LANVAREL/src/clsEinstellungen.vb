@@ -289,7 +289,6 @@ Fehler:
                 dS = dStrJahr & "." & dStrMonat & "." & dStrTag
 
                 If Date.TryParse(dS, cultNew, System.Globalization.DateTimeStyles.None, da) = True Then
-                    da = Date.Parse(dS, cultNew)
                     ' With pAnzDS = 30, that example file is deleted once Now is later than
                     ' 27.02.2016 00:00.
                     If DateAdd(DateInterval.Day, pAnzDS, da) < Now Then
