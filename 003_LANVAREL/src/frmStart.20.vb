@@ -11,7 +11,6 @@ Partial Public Class frmStart
     ''' Any other slot number changes nothing.
     ''' </summary>
     Private Sub KOederEinstellen(ByVal iWelcherKoeder As Integer)
-        Dim iPosInListe As Long
         Dim sTextEntry As String
         Dim dEinheitVorg As Double
         If iWelcherKoeder = 1 Then
@@ -40,7 +39,6 @@ Partial Public Class frmStart
                     Else
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
-                            iPosInListe = STKoederEingeschraenkt(0).IDKoeder
                             cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
@@ -72,7 +70,6 @@ Partial Public Class frmStart
                     Else
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
-                            iPosInListe = STKoederEingeschraenkt(0).IDKoeder
                             cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
@@ -104,7 +101,6 @@ Partial Public Class frmStart
                     Else
                         If lstauswahl.Items.Count <> 0 Then
                             lstauswahl.SelectedIndex = 0
-                            iPosInListe = STKoederEingeschraenkt(0).IDKoeder
                             cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", dEinheitVorg)
                             txtHinweis.Text = dEinheitVorg
                         End If
