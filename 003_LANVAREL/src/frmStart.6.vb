@@ -20,7 +20,7 @@ Partial Public Class frmStart
         ' German culture is used so that time text in the form dd.MM.yyyy HH:mm:ss parses the same
         ' way on every device.
         Dim iIndex As Long, sZielOrg As String, krit As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("de-DE")
-        Dim sSaveAnzkoeder As String = "", sDatum As String, iListeIndex As Long, sDatumDE As String, aktUhr As New clsEinstellungen
+        Dim sSaveAnzkoeder As String = "", sDatum As String, iListeIndex As Long, aktUhr As New clsEinstellungen
         Dim sSchreibString As String, sDauerHaft As String, letzteSummer As Long, sGesMerkenIDKoederName As String, sTextProjektStandort As String
         sTextProjektStandort = ""
 
@@ -521,8 +521,7 @@ Eintragen:
 
                             If lstauswahl.Items.Count <> 0 Then
                                 lstauswahl.SelectedIndex = 0
-                                sDatumDE = STKoederEingeschraenkt(0).IDKoeder
-                                cSchreib.KoederEinheitVorgSuchenausDatei(sDatumDE, "", sSaveAnzkoeder)
+                                cSchreib.KoederEinheitVorgSuchenausDatei(STKoederEingeschraenkt(0).IDKoeder, "", sSaveAnzkoeder)
                                 txtHinweis.Text = sSaveAnzkoeder
 
                             End If
