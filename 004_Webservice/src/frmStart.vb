@@ -8,7 +8,7 @@ Public Class frmStart
     Private DateiwurdeVerarbeitet As Boolean = False
     Private Timerzaehler As Integer = 0
     Private IstGeloescht As Boolean = False
-    Private Sub Button1_Click(ByVal DateiwurdeVerarbeitetsender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         UploadStarten()
     End Sub
 
