@@ -217,8 +217,7 @@ Partial Public Class frmStart
                     us = Nothing
                     Exit Sub
                 End If
-                Dim zeitWert As DateTime
-                If Not DateTime.TryParse(txtZeit.Text, us, Globalization.DateTimeStyles.None, zeitWert) Then
+                If Not IstUhrzeit(txtZeit.Text) Then
                     DeaktIstAktiv = True
                     MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
                     DeaktIstAktiv = False
@@ -233,7 +232,7 @@ Partial Public Class frmStart
                 ' again. kmst
                 ' is "Ja" when that time is more than 5 minutes from now in either direction. For
                 ' example, 14:00 at 14:07 gives 7, so "Ja"; 14:00 at 14:05 gives 5, so "Nein".
-                kmtand = Format(zeitWert, "dd.MM.yyyy HH:mm:ss")
+                kmtand = Format(DateTime.Parse(txtZeit.Text, us), "dd.MM.yyyy HH:mm:ss")
                 If Abs(DateDiff(DateInterval.Minute, DateTime.Parse(kmtand, us), Now)) > 5 Then
                     kmst = "Ja"
                 Else
@@ -275,8 +274,7 @@ Partial Public Class frmStart
                     us = Nothing
                     Exit Sub
                 End If
-                Dim zeitWert As DateTime
-                If Not DateTime.TryParse(txtZeit.Text, us, Globalization.DateTimeStyles.None, zeitWert) Then
+                If Not IstUhrzeit(txtZeit.Text) Then
                     DeaktIstAktiv = True
                     MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
                     DeaktIstAktiv = False
@@ -287,7 +285,7 @@ Partial Public Class frmStart
                 End If
                 kmstand = txtKM.Text
                 txtKM.Text = ""
-                kmtand = Format(zeitWert, "dd.MM.yyyy HH:mm:ss")
+                kmtand = Format(DateTime.Parse(txtZeit.Text, us), "dd.MM.yyyy HH:mm:ss")
                 If Abs(DateDiff(DateInterval.Minute, DateTime.Parse(kmtand, us), Now)) > 5 Then
                     kmst = "Ja"
                 Else

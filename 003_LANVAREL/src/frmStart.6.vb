@@ -56,8 +56,7 @@ Partial Public Class frmStart
                     ' from the clock by more than 5 minutes in either direction, the record is
                     ' flagged "Ja". For example, 08:00 entered at 08:07 gives 7, so "Ja". At 08:04
                     ' it gives 4, so "Nein".
-                    Dim dtZeit As DateTime
-                    If DateTime.TryParse(txtZeit.Text, krit, System.Globalization.DateTimeStyles.None, dtZeit) = False Then
+                    If IstUhrzeit(txtZeit.Text) = False Then
                         txtKm.Text = sIstKm
                         DeaktIstAktiv = True
                         MsgBox("Bitte geben Sie eine gültige Zeit an.", MsgBoxStyle.OkOnly)
@@ -68,7 +67,7 @@ Partial Public Class frmStart
                         krit = Nothing
                         Exit Sub
                     End If
-                    sDatum = Format(dtZeit, "dd.MM.yyyy HH:mm:ss")
+                    sDatum = Format(DateTime.Parse(txtZeit.Text, krit), "dd.MM.yyyy HH:mm:ss")
                     If Math.Abs(DateDiff(DateInterval.Minute, DateTime.Parse(sDatum, krit), Now)) > 5 Then
                         sDauerHaft = "Ja"
                     Else
