@@ -342,7 +342,6 @@ L0:
                 ElseIf UVReih = 7 Then
                     UVERG.Schaedl7 = st
                 End If
-                UVReih = 7
 
 
             End If

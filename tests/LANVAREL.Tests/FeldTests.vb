@@ -267,7 +267,10 @@ Public Class FeldTests
         f.cmdAlle.PerformClick()
         Assert.Equal("Ratte", f.lbUeberschrift.Text)
         Tippe("3")
-        Tippe("")
+        ' The second count (empty: "0") through the button "Weiter".
+        Assert.Equal("Weiter", f.cmdAlle.Text)
+        f.txtHinweis.Text = ""
+        f.cmdAlle.PerformClick()
         Tippe("5")
         Assert.Equal("Röhrenwechsel", f.lbUeberschrift.Text)
         Waehle("Roehre gewechselt")
