@@ -10,7 +10,7 @@ Partial Public Class frmStart
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub WLANAbgleichstarten()
+    Private Function WLANAbgleichstarten() As Boolean
         DeaktIstAktiv = True
         Try
             If Me.LetzterEintragSchreiben() Then
@@ -28,6 +28,7 @@ Partial Public Class frmStart
                     oStartProzess.StartInfo.FileName = sFileName
                     oStartProzess.Start()
                     oStartProzess = Nothing
+                    WLANAbgleichstarten = True
                 End If
             End If
 
@@ -38,7 +39,7 @@ Partial Public Class frmStart
             Bluetooth_Lief = False
         End Try
 
-    End Sub
+    End Function
 
     Private Function LetzterEintragSchreiben() As Boolean
 
@@ -507,13 +508,12 @@ Partial Public Class frmStart
         End If
     End Sub
     Private Sub mnuWLAN_Click(sender As Object, e As EventArgs) Handles mnuWLAN.Click
-        ' The menu requires the copy under DRAVATRO_ERG\Updates, while WLANAbgleichstarten launches the
-        ' one under DRAVATRO_ERG\DRAVATRO. Beenden runs even if the last entry could not be written.
-        If File.Exists(".\DRAVATRO_ERG\Updates\Scan_Komm.exe") Then
+        ' The program ends only when the sync tool under DRAVATRO_ERG\DRAVATRO was started, which
+        ' needs the last entry written.
+        If File.Exists(".\DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe") Then
             'abmelden
             DeaktIstAktiv = True
-            WLANAbgleichstarten()
-            Call Beenden()
+            If WLANAbgleichstarten() Then Call Beenden()
             DeaktIstAktiv = False
         End If
     End Sub

@@ -463,8 +463,9 @@ Public Class MaskenTests
         End Using
     End Sub
 
-    ' "WLAN Datenaustausch": the last station is noted, DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe is
-    ' started (here a managed stand-in that leaves a file, as Mono runs 001's build) and 003 ends.
+    ' "WLAN Datenaustausch": before a station is scanned it asks for one and 003 stays; then the
+    ' last station is noted, DRAVATRO_ERG\DRAVATRO\Scan_Komm.exe is started (here a managed
+    ' stand-in that leaves a file, as Mono runs 001's build) and 003 ends.
     <Fact>
     Public Sub WLANStartetScanKommUndEndet()
         Dim sMarke As String = Path.Combine(d, "gestartet.txt")
@@ -482,6 +483,10 @@ Public Class MaskenTests
         ab.Save("Scan_Komm.exe")
         File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "Updates", "Scan_Komm.exe"), "neu")
         Dim f As frmStart = Start()
+        IndexLetzter_Kontrolleintrag = 1000000
+        f.mnuWLAN.PerformClick()
+        Assert.Contains("Bitte scannen Sie zunächst eine Station", Meldungen)
+        Assert.True(f.Visible)
         Stationen(f)
         Dim bOffen As Boolean
         f.BeginInvoke(New MethodInvoker(Sub()
