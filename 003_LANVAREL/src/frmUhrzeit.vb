@@ -44,16 +44,13 @@ Public Class frmUhrzeit
 
         rectScreen = System.Windows.Forms.Screen.PrimaryScreen.Bounds
         stringInputH = CStr(rectScreen.Height)
-        ' ScreenHoehe takes the screen height, but stringInputH is then reused for the form's own
-        ' height. The height factor therefore comes from Me.Height, while the width factor comes
-        ' from the screen width.
+        ' Both factors come from the screen: the height from its height, the width from its width.
         ScreenHoehe = CInt(stringInputH)
-        stringInputH = CStr(Me.Height)
         stringInputB = CStr(rectScreen.Width)
 
         If IsNumeric(stringInputH) Then
             doubleHoehe = CDbl(stringInputH)
-            ' Height relative to 320, for example 640 gives 2.0 and 268 gives 0.8375.
+            ' Height relative to 320, for example 640 gives 2.0 and 320 gives 1.0.
             doubleAufHoehe = doubleHoehe / 320
         Else
             doubleAufHoehe = 0

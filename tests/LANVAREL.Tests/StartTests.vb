@@ -85,14 +85,16 @@ Public Class StartTests
         Return sGesehen
     End Function
 
-    ' OK in frmUhrzeit: the helper program is copied, the start is logged, and frmStart runs with
-    ' the employee list (with its template ids); the step order is written, and the run's state
-    ' is reset (with entry 22 on, trap and baits count as taken over).
+    ' OK in frmUhrzeit: the helper program is copied, the start is logged, the height scales by the
+    ' screen's height / 320, and frmStart runs with the employee list (with its template ids); the
+    ' step order is written, and the run's state is reset (with entry 22 on, trap and baits count
+    ' as taken over).
     <Fact>
     Public Sub MainZeigtNachOKDieMitarbeiter()
         File.WriteAllText(Path.Combine(d, "DRAVATRO_ERG", "Updates", "Scan_Komm.exe"), "neu")
         Kontrollerg.FalleUebernommen = False
         Assert.Equal("Mitarbeiter:Mueller, Hans|Schmidt, Anna", MainLaufen("cmdOK"))
+        Assert.Equal(Screen.PrimaryScreen.Bounds.Height / 320, AufloesungHoehe)
         Assert.Equal("7", MitarbeiterD(1).IdVorlage)
         Assert.Equal(22, File.ReadAllLines(Path.Combine(sExe, "Einstellungen.txt")).Length)
         Assert.True(Kontrollerg.FalleUebernommen)
