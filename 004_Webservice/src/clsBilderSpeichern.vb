@@ -92,13 +92,13 @@ Public Class clsBilderSpeichern
 
         bFehler = False 'Bool-Variable setzen für eventl. Probleme
         Try
-            ' All lists of the template are deleted before any file is read. If an upload then
+            ' GetFiles throws if the list folder does not exist. That case ends in the Catch
+            ' below as an unexpected error, before any list is deleted.
+            Dim sDateien() As String = IO.Directory.GetFiles(sListenPfad, "*.*", SearchOption.TopDirectoryOnly) 'liest die Dateien in diesem Pfad
+            ' All lists of the template are deleted before any file is uploaded. If an upload then
             ' fails, the deleted rows are not restored and the template keeps only the lists
             ' written so far.
             If ListenLoeschen(idVorlage) = True Then
-                ' GetFiles throws if the list folder does not exist. That case ends in the Catch
-                ' below as an unexpected error.
-                Dim sDateien() As String = IO.Directory.GetFiles(sListenPfad, "*.*", SearchOption.TopDirectoryOnly) 'liest die Dateien in diesem Pfad
                 If Not IsNothing(sDateien) Then
                     Dim di As New System.IO.DirectoryInfo(sListenPfad)
                     iAnzahl = di.GetFiles.Length 'Anzahl der Dateien im Ordner

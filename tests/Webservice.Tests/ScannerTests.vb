@@ -161,6 +161,11 @@ Public Class ScannerTests
     <Fact>
     Public Sub ListeInDbErsetztDieListenDerVorlage()
         Abfrage("INSERT INTO listen (list_name, list_inhalt, id_techniker, upload_datum, file_size, idVorlage) VALUES ('lst_alt.txt', 'x', 9801, NOW(), 1, 9801)")
+        ' Without the list folder the run reports an error and the template keeps its lists.
+        Directory.Delete(sListen)
+        Assert.Contains("Fehler aufgetreten", BisZurMeldung(Verbindung & "ºliste_in_dbº9801ºscantestº1.2.3"))
+        Assert.Equal(1L, Abfrage("SELECT count(*) FROM listen WHERE idVorlage = 9801 AND list_name = 'lst_alt.txt'"))
+        Directory.CreateDirectory(sListen)
         File.WriteAllText(Path.Combine(sListen, "lst_projekt.txt"), "P1" & vbCrLf)
         Starten(Verbindung & "ºliste_in_dbº9801ºscantestº1.2.3", "Ja")
         Assert.Equal(1L, Abfrage("SELECT count(*) FROM listen WHERE idVorlage = 9801"))
