@@ -567,12 +567,12 @@ Public Class clsDbStatements
                 Else
                     rdCounter.Close()
                     Try
-                        strSQLCounter = " SELECT user_zuordnung.U_ID_zuordnung From user_zuordnung WHERE (((user_zuordnung.U_ID_zuordnung) Like ?username ));"
+                        strSQLCounter = " SELECT user_zuordnung.U_ID_zuordnung From user_zuordnung WHERE (((user_zuordnung.anm_zuordnung) Like ?username ));"
                         cmCounter.CommandText = strSQLCounter
                         rdCounter = cmCounter.ExecuteReader()
                         rdCounter.Read()
                         If rdCounter.HasRows = True Then
-                            IDUserZuordnungVorhanden = rdCounter("U_ID")
+                            IDUserZuordnungVorhanden = rdCounter("U_ID_zuordnung")
                             rdCounter.Close()
                         Else
                             IDUserZuordnungVorhanden = False
@@ -747,6 +747,7 @@ Public Class clsDbStatements
                     sVorlagennamen(icounter) = rdAnmeldenamen("Vorlagenname")
                     icounter = icounter + 1
                 End While
+                AlleVorlagen = True
             Else
                 sFehler = "Es wurden keine Vorlagen in der Datenbank gefunden."
             End If
