@@ -310,7 +310,7 @@ Partial Friend Class frm_usercontrol
 	
 	Private Sub treeDaten_AfterCheck(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeViewEventArgs) Handles treeDaten.AfterCheck
 		Dim Node As System.Windows.Forms.TreeNode = eventArgs.Node
-        txtindex.Text = CType(treeDaten.SelectedNode.Tag, String)
+        txtindex.Text = CType(Node.Tag, String)
     End Sub
 	
     Private Sub treeDaten_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles treeDaten.NodeMouseClick
